@@ -1,0 +1,10 @@
+Option Strict On
+Option Explicit On
+Imports System
+Namespace DHTMLEDLib
+    ''' <summary>
+    ''' Handler for onmouseup; no position or button is passed here.
+    ''' </summary>
+    <System.Runtime.InteropServices.ComVisible(False)> _
+    Public Delegate Sub _DHTMLEditEvents_onmouseupEventHandler()
+End Namespace
