@@ -886,6 +886,12 @@ namespace DraroTro.Library
         }
 
         [ComVisible(true)]
+        public static System.Drawing.Drawing2D.GraphicsPath GetRoundedRectangle(this Rectangle rectangle, float cornerRadius, int padding)
+        {
+            return MyGraphics.GetRoundedRectangle(rectangle, cornerRadius, padding);
+        }
+
+        [ComVisible(true)]
         public static Rectangle ToRectangle(this RectangleF rectanglF)
         {
             return new Rectangle(Convert.ToInt32(rectanglF.Left), Convert.ToInt32(rectanglF.Top), Convert.ToInt32(rectanglF.Width), Convert.ToInt32(rectanglF.Height));

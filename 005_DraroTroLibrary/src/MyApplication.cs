@@ -71,3 +71,12 @@ namespace DraroTro.Library
         }
     }
 }
+
+namespace DraroTro.Library
+{
+    /// <summary>The calling assembly's information, under the name the controls use.</summary>
+    [ComVisible(true)]
+    public class AssemblyInfo : MyApplication
+    {
+    }
+}

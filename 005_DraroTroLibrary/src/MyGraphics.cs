@@ -114,6 +114,11 @@ namespace DraroTro.Library
                     graphics.DrawImage(image, rectangle, destRect, GraphicsUnit.Pixel);
                     break;
                 case eStretchMode.MiddleClippedToFit:
+                case eStretchMode.Stretch:
+                case eStretchMode.Full:
+                case eStretchMode.ActualWidth:
+                    var sourceRect = GetSourceRectangle(image, ref rectangle, strecthMode);
+                    graphics.DrawImage(image, rectangle, sourceRect, GraphicsUnit.Pixel);
                     break;
                 case eStretchMode.SliceYToFit:
                     rectangle.Width = rectangle.Width * 3;
@@ -128,7 +133,7 @@ namespace DraroTro.Library
         }
 
         [ComVisible(true)]
-        public static void DrawImage(Graphics graphics, Image image, Rectangle rectangle, eStretchMode strecthMode, float alpha)
+        public static void DrawImage(Graphics graphics, Image image, Rectangle rectangle, [Optional, DefaultParameterValue(eStretchMode.None)] eStretchMode strecthMode, float alpha)
         {
             using (ImageAttributes imageAttributes = new ImageAttributes())
             {
@@ -140,6 +145,11 @@ namespace DraroTro.Library
                         graphics.DrawImage(image, rectangle, 0, 0, image.Width, image.Height, GraphicsUnit.Pixel, imageAttributes);
                         break;
                     case eStretchMode.MiddleClippedToFit:
+                    case eStretchMode.Stretch:
+                    case eStretchMode.Full:
+                    case eStretchMode.ActualWidth:
+                        var sourceRect = GetSourceRectangle(image, ref rectangle, strecthMode);
+                        graphics.DrawImage(image, rectangle, sourceRect.X, sourceRect.Y, sourceRect.Width, sourceRect.Height, GraphicsUnit.Pixel, imageAttributes);
                         break;
                     case eStretchMode.SliceYToFit:
                         rectangle.Width = rectangle.Width * 3;
@@ -150,6 +160,28 @@ namespace DraroTro.Library
                         break;
                 }
             }
+        }
+
+        /// <summary>
+        /// The part of the image that MiddleClippedToFit, Stretch, Full and ActualWidth draw;
+        /// the rectangle is narrowed to where that part goes when it is not scaled.
+        /// </summary>
+        private static Rectangle GetSourceRectangle(Image image, ref Rectangle rectangle, eStretchMode stretchMode)
+        {
+            Rectangle source = new Rectangle(0, 0, image.Width, image.Height);
+            switch (stretchMode)
+            {
+                case eStretchMode.MiddleClippedToFit:
+                    Rectangle middle = new Rectangle((image.Width - rectangle.Width) / 2, (image.Height - rectangle.Height) / 2, rectangle.Width, rectangle.Height);
+                    source.Intersect(middle);
+                    rectangle = new Rectangle(rectangle.X + source.X - middle.X, rectangle.Y + source.Y - middle.Y, source.Width, source.Height);
+                    break;
+                case eStretchMode.ActualWidth:
+                    source.Width = Math.Min(image.Width, rectangle.Width);
+                    rectangle.Width = source.Width;
+                    break;
+            }
+            return source;
         }
 
         [ComVisible(true)]

@@ -919,7 +919,7 @@ namespace DraroTro.Library
         {
             switch (direction)
             {
-                case eDirection.Forward:
+                case eDirection.Ascending:
                     return "ASC";
                 default:
                     return "DESC";

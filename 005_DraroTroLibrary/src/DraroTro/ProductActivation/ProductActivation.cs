@@ -115,3 +115,10 @@ namespace DraroTro.Library.DraroTro.ProductActivation {
         }
     }
 }
+
+namespace DraroTro.Library.DraroTro.ProductActivation {
+    
+    /// <remarks/>
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")]
+    public delegate void ActivateProductCompletedEventHandler(object sender, System.ComponentModel.AsyncCompletedEventArgs e);
+}
