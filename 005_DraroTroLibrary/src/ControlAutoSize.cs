@@ -16,7 +16,8 @@ namespace DraroTro.Library
         }
 
         /// <summary>
-        /// The size that holds every visible child with its margin, plus the container's padding.
+        /// The size that holds every child but the ignored ones, with its margin, plus the
+        /// container's padding.
         /// With iterateChildren, each child container is first measured by its own children.
         /// </summary>
         [ComVisible(true)]
@@ -27,7 +28,7 @@ namespace DraroTro.Library
 
             foreach (Control child in containerControl.Controls)
             {
-                if (!child.Visible || controlsToIgnore.Contains(child))
+                if (controlsToIgnore.Contains(child))
                     continue;
 
                 Size size = child.Size;

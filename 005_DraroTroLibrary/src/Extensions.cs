@@ -836,6 +836,7 @@ namespace DraroTro.Library
             StringBuilder builder = new StringBuilder();
 
             string[] words = Regex.Split(text, " ");
+            int added = 0;
 
             for (int wordCount = 0; wordCount < words.Length; wordCount++)
             {
@@ -844,10 +845,11 @@ namespace DraroTro.Library
                 if (!string.IsNullOrEmpty(word.Trim()))
                 {
                     builder.Append(string.Format("{0} ", word));
+                    added++;
 
-                    if(wordCount == numberOfWords)
+                    if(added == numberOfWords)
                     {
-                        return builder.ToString();
+                        return builder.ToString().Trim();
                     }
                 }
             }

@@ -26,8 +26,9 @@ namespace DraroTro.Library
                 throw new FileNotFoundException(Keys.ErrorMessages.FileDoesNotExist, filePath);
 
             using (Icon icon = Icon.ExtractAssociatedIcon(filePath))
+            using (Bitmap image = new Bitmap(icon.ToBitmap(), size, size))
             {
-                return new Icon(icon, size, size);
+                return Icon.FromHandle(image.GetHicon());
             }
         }
     }

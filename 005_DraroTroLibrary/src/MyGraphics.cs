@@ -117,8 +117,8 @@ namespace DraroTro.Library
                 case eStretchMode.Stretch:
                 case eStretchMode.Full:
                 case eStretchMode.ActualWidth:
-                    var sourceRect = GetSourceRectangle(image, ref rectangle, strecthMode);
-                    graphics.DrawImage(image, rectangle, sourceRect, GraphicsUnit.Pixel);
+                    Rectangle sourceRect;
+                    graphics.DrawImage(image, GetDestination(image, rectangle, strecthMode, out sourceRect), sourceRect, GraphicsUnit.Pixel);
                     break;
                 case eStretchMode.SliceYToFit:
                     rectangle.Width = rectangle.Width * 3;
@@ -148,8 +148,8 @@ namespace DraroTro.Library
                     case eStretchMode.Stretch:
                     case eStretchMode.Full:
                     case eStretchMode.ActualWidth:
-                        var sourceRect = GetSourceRectangle(image, ref rectangle, strecthMode);
-                        graphics.DrawImage(image, rectangle, sourceRect.X, sourceRect.Y, sourceRect.Width, sourceRect.Height, GraphicsUnit.Pixel, imageAttributes);
+                        Rectangle sourceRect;
+                        graphics.DrawImage(image, GetDestination(image, rectangle, strecthMode, out sourceRect), sourceRect, GraphicsUnit.Pixel, imageAttributes);
                         break;
                     case eStretchMode.SliceYToFit:
                         rectangle.Width = rectangle.Width * 3;
@@ -163,12 +163,14 @@ namespace DraroTro.Library
         }
 
         /// <summary>
-        /// The part of the image that MiddleClippedToFit, Stretch, Full and ActualWidth draw;
-        /// the rectangle is narrowed to where that part goes when it is not scaled.
+        /// Where MiddleClippedToFit, Stretch, Full and ActualWidth draw the source part of the
+        /// image: the rectangle's top left, top right and bottom left corners, for the
+        /// rectangle narrowed to where an unscaled part goes. (Mono's libgdiplus does not
+        /// scale a rectangle to rectangle draw in one direction only; to corner points it does.)
         /// </summary>
-        private static Rectangle GetSourceRectangle(Image image, ref Rectangle rectangle, eStretchMode stretchMode)
+        private static Point[] GetDestination(Image image, Rectangle rectangle, eStretchMode stretchMode, out Rectangle source)
         {
-            Rectangle source = new Rectangle(0, 0, image.Width, image.Height);
+            source = new Rectangle(0, 0, image.Width, image.Height);
             switch (stretchMode)
             {
                 case eStretchMode.MiddleClippedToFit:
@@ -181,7 +183,7 @@ namespace DraroTro.Library
                     rectangle.Width = source.Width;
                     break;
             }
-            return source;
+            return new[] { rectangle.Location, new Point(rectangle.Right, rectangle.Top), new Point(rectangle.Left, rectangle.Bottom) };
         }
 
         [ComVisible(true)]

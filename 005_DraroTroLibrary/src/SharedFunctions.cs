@@ -345,7 +345,7 @@ namespace DraroTro.Library
         [ComVisible(true)]
         public static string GetValidationSQL(string sql)
         {
-            sql = sql.Trim().ToLower().Replace(System.Environment.NewLine, " ");
+            sql = sql.Trim().Replace(System.Environment.NewLine, " ");
 
             string[] splits = sql.Split(' ');
             List<string> items = new List<string>();
@@ -356,20 +356,20 @@ namespace DraroTro.Library
                         items.Add(str);
             }
 
-            if (items[0] != "select")
+            if (items[0].ToLower() != "select")
                 throw new Exception("The sql is not a valid select statement");
 
-            if (items[1] == "top")
+            if (items[1].ToLower() == "top")
             {
                 items[2] = "1"; //set the count to 1
             }
-            else if (items[1] == "distinct" && items[2] == "top")
+            else if (items[1].ToLower() == "distinct" && items[2].ToLower() == "top")
             {
                 items[3] = "1"; //set the count to 1
             }
             else
             {
-                string action = items[1];
+                string action = items[1].ToLower();
                 switch (action)
                 {
                     case "count":
