@@ -6,7 +6,7 @@ Public MustInherit Class CustomPropertyManager
     Implements DraroTro.Library.ICustomProperty
 
 #Region "Properties"
-    Public Property CustomProperties As New List(Of Library.CustomProperty)
+    Public Property CustomProperties As New List(Of Library.CustomProperty) Implements Library.ICustomProperty.CustomProperties
 #End Region
 
 #Region "Methods"

@@ -23,7 +23,7 @@ Public Class EmlAttachment
 #Region "Methods"
     Private Sub UpdatePropertiesFromSafeAttachment()
 
-        Dim cdoStream As ADODB.Stream = cdoAttachment.GetStream
+        Dim cdoStream As ADODB.Stream = cdoAttachment.GetDecodedContentStream
         Dim rrStream As System.Runtime.InteropServices.ComTypes.IStream = cdoStream
 
         ' The array is sized to the whole stream: a Size of 10 gives indices 0 to 9, and a Size of

@@ -18,6 +18,11 @@ Public Class EmlEmail
     Private Const OutlookExpressImportanceField As String = "urn:schemas:httpmail:importance"
     Private Const OutlookImportanceField As String = "urn:schemas:mailheader:X-Priority"
     Private Const XNotesItem As String = "X-Notes-Item"
+    ''' <summary>
+    ''' CDO separates addresses with commas; a comma or semicolon inside a quoted name separates
+    ''' nothing.
+    ''' </summary>
+    Private Const RecipientSeparator As String = "[,;](?=(?:[^""]*""[^""]*"")*[^""]*$)"
 
     Private emlFilePath As String
     Private cdoMessage As CDO.Message
@@ -173,7 +178,7 @@ Public Class EmlEmail
 
     Private Function GetRecipientsFromToCcBccFields() As List(Of EmailRecipient)
         Dim recipients As New List(Of EmailRecipient)
-        Dim recipientStrings() As String = Me.cdoMessage.To.Split(";")
+        Dim recipientStrings() As String = Regex.Split(Me.cdoMessage.To, RecipientSeparator)
         For Each recipientString As String In recipientStrings
             Dim recipient As EmailRecipient = GetRecipientFromRecipientString(recipientString)
             If (recipient IsNot Nothing) Then
@@ -182,7 +187,7 @@ Public Class EmlEmail
             End If
         Next
 
-        recipientStrings = Me.cdoMessage.CC.Split(";")
+        recipientStrings = Regex.Split(Me.cdoMessage.CC, RecipientSeparator)
         For Each recipientString As String In recipientStrings
             Dim recipient As EmailRecipient = GetRecipientFromRecipientString(recipientString)
             If (recipient IsNot Nothing) Then
@@ -191,7 +196,7 @@ Public Class EmlEmail
             End If
         Next
 
-        recipientStrings = Me.cdoMessage.BCC.Split(";")
+        recipientStrings = Regex.Split(Me.cdoMessage.BCC, RecipientSeparator)
         For Each recipientString As String In recipientStrings
             Dim recipient As EmailRecipient = GetRecipientFromRecipientString(recipientString)
             If (recipient IsNot Nothing) Then

@@ -43,3 +43,13 @@ Public Enum eReportType As Integer
     Analytics = 0
     Custom = 1
 End Enum
+
+''' <summary>
+''' Outlook's item types, with Outlook's own values, as CreateItem takes them.
+''' </summary>
+Public Enum OlItemType As Integer
+    olMailItem = 0
+    olAppointmentItem = 1
+    olContactItem = 2
+    olTaskItem = 3
+End Enum

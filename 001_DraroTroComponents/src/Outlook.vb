@@ -31,7 +31,7 @@ Public Class Outlook : Implements IDisposable
 	Private Shared _CurrentUserEmailAddress As String
 	Public Shared ReadOnly Property CurrentUserEmailAddress() As String
 		Get
-			Return _CurrentUser
+			Return _CurrentUserEmailAddress
 		End Get
 	End Property
 
@@ -186,7 +186,7 @@ Public Class Outlook : Implements IDisposable
 		' Purpose: Get Current User Email Address
 		'*********************************************************
 		'
-		Dim mailRecip As Object = Nothing
+		Dim mailRecip As Object = safeCurrentUser
 		If mailRecip IsNot Nothing Then
 			Try
 				Return mailRecip.Fields(MapiPropertyTags.PR_SMTP_ADDRESS).ToString
@@ -220,7 +220,6 @@ Public Class Outlook : Implements IDisposable
 
 			If OutlookApplication IsNot Nothing Then
 				Try
-					OutlookApplication.DisplayAlerts = 0
 					' This ends the Outlook application shared by every instance.
 					OutlookApplication.Quit()
 					OutlookApplication = Nothing

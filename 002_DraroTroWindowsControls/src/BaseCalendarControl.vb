@@ -61,15 +61,10 @@ Public MustInherit Class BaseCalendarControl
 
 #Region "Unique Events"
 
-    <ComVisible(True)>
     Public Event SelectedDateChanged As EventHandler(Of CalendarDateEventArgs)
-    <ComVisible(True)>
     Public Event CalendarViewModeChanged As EventHandler
-    <ComVisible(True)>
     Public Event DaysLoaded As EventHandler
-    <ComVisible(True)>
     Public Event Navigated As EventHandler(Of CalendarNavigateEventArgs)
-    <ComVisible(True)>
     Public Event LoadComplete As EventHandler
 
 #End Region
@@ -122,17 +117,17 @@ Public MustInherit Class BaseCalendarControl
         Select Case CalendarViewMode
             Case eCalendarViewMode.Month
                 Dim intReturnValue As Integer = 0
-                If e.KeyCode = Keys.Left Then
+                If e.KeyCode = Windows.Forms.Keys.Left Then
                     SelectedDate = SelectedDate.AddDays(-1)
-                ElseIf e.KeyCode = Keys.Right Then
+                ElseIf e.KeyCode = Windows.Forms.Keys.Right Then
                     SelectedDate = SelectedDate.AddDays(1)
-                ElseIf e.KeyCode = Keys.Up Then
+                ElseIf e.KeyCode = Windows.Forms.Keys.Up Then
                     SelectedDate = SelectedDate.AddDays(-7)
-                ElseIf e.KeyCode = Keys.Down Then
+                ElseIf e.KeyCode = Windows.Forms.Keys.Down Then
                     SelectedDate = SelectedDate.AddDays(7)
-                ElseIf e.KeyCode = Keys.PageUp Then
+                ElseIf e.KeyCode = Windows.Forms.Keys.PageUp Then
                     SelectedDate = SelectedDate.AddMonths(-1)
-                ElseIf e.KeyCode = Keys.PageDown Then
+                ElseIf e.KeyCode = Windows.Forms.Keys.PageDown Then
                     SelectedDate = SelectedDate.AddMonths(1)
                 Else
 
@@ -482,13 +477,13 @@ Public MustInherit Class BaseCalendarControl
 
         ' Arrow keys must be reported as input keys, or the form uses them to move focus and
         ' KeyDown never receives them.
-        If keyData = Keys.Left Then
+        If keyData = Windows.Forms.Keys.Left Then
             Return True
-        ElseIf keyData = Keys.Right Then
+        ElseIf keyData = Windows.Forms.Keys.Right Then
             Return True
-        ElseIf keyData = Keys.Up Then
+        ElseIf keyData = Windows.Forms.Keys.Up Then
             Return True
-        ElseIf keyData = Keys.Down Then
+        ElseIf keyData = Windows.Forms.Keys.Down Then
             Return True
         End If
 

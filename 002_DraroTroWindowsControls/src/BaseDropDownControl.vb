@@ -231,16 +231,16 @@ Imports DraroTro.Library.Extensions
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub BaseDropDownControl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles underlyingTextBox.KeyDown, Me.KeyDown
-        If e.KeyCode = Keys.Escape Then
+        If e.KeyCode = Windows.Forms.Keys.Escape Then
             HideDropDownForm()
             e.SuppressKeyPress = True
-        ElseIf e.KeyCode = Keys.Return Then
+        ElseIf e.KeyCode = Windows.Forms.Keys.Return Then
             HideDropDownForm()
             e.SuppressKeyPress = True
-        ElseIf e.KeyCode = Keys.F4 AndAlso Not e.Alt Then
+        ElseIf e.KeyCode = Windows.Forms.Keys.F4 AndAlso Not e.Alt Then
             If DropDownForm.Visible Then HideDropDownForm() Else DropDownClick()
             e.SuppressKeyPress = True
-        ElseIf e.Shift And e.KeyCode = Keys.Tab Then 'ignore shift tab and allow form to do its thing
+        ElseIf e.Shift And e.KeyCode = Windows.Forms.Keys.Tab Then 'ignore shift tab and allow form to do its thing
             HideDropDownForm()
         End If
     End Sub

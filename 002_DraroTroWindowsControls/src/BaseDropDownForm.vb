@@ -90,7 +90,7 @@ Public MustInherit Class BaseDropDownForm
     End Sub
 
     Private Sub Form_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then
+        If e.KeyCode = Windows.Forms.Keys.Escape Then
             Hide()
             e.SuppressKeyPress = True
         End If

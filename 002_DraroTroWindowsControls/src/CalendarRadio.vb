@@ -16,7 +16,6 @@ Public Class CalendarRadio
     <System.Runtime.InteropServices.ComVisible(True)> _
     Public Shared RadioButtonCheckedHoverImage As Image = My.Resources.radio_checked_on
 
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event CheckedChanged As EventHandler
 
     Public Sub New(ByVal Text As String, ByVal Action As Integer, ByVal Checked As Boolean, ByVal Font As Font, ByVal Location As Point)

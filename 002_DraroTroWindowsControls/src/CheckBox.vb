@@ -18,19 +18,14 @@ Public Class CheckBox
 
 #Region " Interface Methods "
 
-    <ComVisible(True)> _
-    Public Event ValueChanged As EventHandler _
-        Implements IControl.ValueChanged
+    Public Event ValueChanged As EventHandler
 
-    <ComVisible(True)> _
     Public Event Validating As EventHandler(Of ValidatingEventArgs) _
         Implements IControl.Validating
 
-    <ComVisible(True)> _
     Public Event DisplayIndexChanged As EventHandler(Of DraroTro.Library.IndexEventArgs) _
-        Implements IControl.DisplayIndexChanged
+        Implements IMenuItem.DisplayIndexChanged
 
-    <ComVisible(True)> _
     Public Event MenuItemAnchorChanged As EventHandler _
         Implements IMenuItem.MenuItemAnchorChanged
 
@@ -73,8 +68,7 @@ Public Class CheckBox
 
     Private _ValidateImmediately As Boolean
     <ComVisible(True)> _
-    Public Property ValidateImmediately() As Boolean _
-        Implements DraroTro.Library.IControl.ValidateImmediately
+    Public Property ValidateImmediately() As Boolean
         Get
             Return _ValidateImmediately
         End Get
@@ -85,7 +79,7 @@ Public Class CheckBox
 
     Private _DisplayIndex As Integer
     <ComVisible(True)> _
-    Public Property DisplayIndex() As Integer Implements IControl.DisplayIndex
+    Public Property DisplayIndex() As Integer Implements IMenuItem.DisplayIndex
         Get
             Return _DisplayIndex
         End Get
@@ -113,7 +107,7 @@ Public Class CheckBox
 
     Private _Action As Integer
     <ComVisible(True)> _
-    Public Property Action() As Integer Implements DraroTro.Library.IMenuItem.Action
+    Public Property Action() As Integer
         Get
             Return _Action
         End Get
@@ -214,7 +208,7 @@ Public Class CheckBox
     End Sub
 
     <ComVisible(True)> _
-    Public Shadows Sub Focus()
+    Public Shadows Sub Focus() Implements IControl.Focus
         MyBase.Focus()
     End Sub
 End Class

@@ -40,17 +40,14 @@ Friend Class ComboDropDownForm
 
     <ComVisible(True)> _
     Public Delegate Sub ItemSelectedEventHandler(ByVal Item As ListItem)
-    <ComVisible(True)> _
     Public Event ItemSelected As ItemSelectedEventHandler
 
     <ComVisible(True)> _
     Public Delegate Sub SelectedIndexChangedEventHandler(ByVal Index As Integer)
-    <ComVisible(True)> _
     Public Event SelectedIndexChanged As SelectedIndexChangedEventHandler
 
     <ComVisible(True)> _
     Public Delegate Sub DroppedDownChangedEventHandler(ByVal DropedDown As Boolean)
-    <ComVisible(True)> _
     Public Event DroppedDownChanged As DroppedDownChangedEventHandler
 
 #End Region
@@ -63,7 +60,7 @@ Friend Class ComboDropDownForm
     Private Sub ComboList1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
         Handles ComboList1.KeyUp
         ' Escape only hides the form, so the same instance can be shown again.
-        If e.KeyCode = Keys.Escape Then Me.Hide()
+        If e.KeyCode = Windows.Forms.Keys.Escape Then Me.Hide()
     End Sub
 
     Private Sub ComboList1_SelectedIndexChanged(ByVal sender As Object, ByVal Index As Integer) _

@@ -157,9 +157,9 @@ Public Class ComboList
             Return Listbox1.SelectedIndex
         End Get
     End Property
-    <ComVisible(True)> Property BorderColor() As Color = Library.Styles.Colors.DefaultFocusBorderColor
-    <ComVisible(True)> Property SelectionBorderColor() As Color = Library.Styles.Colors.DefaultFocusBorderColor
-    <ComVisible(True)> Property SelectionBackColor() As Color = Library.Styles.Colors.BlueLight
+    <ComVisible(True)> Property BorderColor() As Color = Styles.Colors.DefaultFocusBorderColor
+    <ComVisible(True)> Property SelectionBorderColor() As Color = Styles.Colors.DefaultFocusBorderColor
+    <ComVisible(True)> Property SelectionBackColor() As Color = Styles.Colors.BlueLight
 
     ''' <summary>
     ''' Row count at which the drop-down height stops growing and the list scrolls instead.
@@ -341,10 +341,10 @@ Public Class ComboList
             Dim path As Drawing2D.GraphicsPath = GetHighlightPath(ProposedBounds)
 
             ' The gradient uses the rectangle inset by 2 pixels, while the path uses the full row.
-            Using gradientBrush As New Drawing2D.LinearGradientBrush(GetHighLightRectangle(e.Bounds), Library.Styles.Colors.DefaultHighlightTopColor, Library.Styles.Colors.DefaultHighlightBottomColor, 90.0F)
+            Using gradientBrush As New Drawing2D.LinearGradientBrush(GetHighLightRectangle(e.Bounds), Styles.Colors.DefaultHighlightTopColor, Styles.Colors.DefaultHighlightBottomColor, 90.0F)
                 e.Graphics.FillPath(gradientBrush, path)
             End Using
-            Using pn As New Pen(Library.Styles.Colors.DefaultHighlightBorderColor)
+            Using pn As New Pen(Styles.Colors.DefaultHighlightBorderColor)
                 e.Graphics.DrawPath(pn, path)
             End Using
             path.Dispose()
@@ -414,7 +414,7 @@ Public Class ComboList
     End Sub
 
     Private Sub Listbox1_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Listbox1.KeyUp
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Windows.Forms.Keys.Enter Then
             RaiseItemSelectedEvent()
         End If
     End Sub

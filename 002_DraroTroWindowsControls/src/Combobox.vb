@@ -10,24 +10,15 @@ Public Class ComboBox
 
     Public Delegate Sub UpdateTextCallback()
 
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event SelectionChanged As EventHandler
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event ItemSelected As EventHandler(Of DraroTro.WindowsControls.ComboBoxItemArgs)
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event DroppedDownChanged As EventHandler
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event DataSourceChanged As EventHandler(Of DraroTro.Library.DataEventArgs)
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event ComboboxTextChanged As EventHandler
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event Validating As EventHandler(Of DraroTro.Library.ValidatingEventArgs) Implements DraroTro.Library.IControl.Validating
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event ValueChanged As EventHandler
-    <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Event DisplayIndexChanged As EventHandler(Of DraroTro.Library.IndexEventArgs)
-    <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Event MenuItemAnchorChanged As EventHandler
+    Public Event DisplayIndexChanged As EventHandler(Of DraroTro.Library.IndexEventArgs) Implements DraroTro.Library.IMenuItem.DisplayIndexChanged
+    Public Event MenuItemAnchorChanged As EventHandler Implements DraroTro.Library.IMenuItem.MenuItemAnchorChanged
 
     Dim WithEvents filterTimer As System.Timers.Timer
     Private WithEvents textBox As DraroTroTextBox
@@ -41,12 +32,13 @@ Public Class ComboBox
     Private Shared DropDownArrowOnImage As System.Drawing.Bitmap = My.Resources.dropdownon1
 
     Private isFilteringTextbox As Boolean
+    Private ignoreTextChangeEvents As Boolean
     Private textLength As Integer
     Private filter As String
 
     Dim _LabelText As String = ""
     <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Property LabelText() As String Implements DraroTro.Library.IControl.LabelText
+    Public Property LabelText() As String
         Get
             Return _LabelText
         End Get
@@ -97,7 +89,7 @@ Public Class ComboBox
     End Property
     Private _Value As Object
     <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Overrides Property Value() As Object
+    Public Overrides Property Value() As Object Implements DraroTro.Library.IControl.Value
         Get
             Return _Value
         End Get
@@ -179,7 +171,7 @@ Public Class ComboBox
     End Property
     Private _DisplayMember As String = ""
     <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Property DisplayMember As String Implements DraroTro.Library.IMenuItem.DisplayMember
+    Public Property DisplayMember As String
         Get
             Return _DisplayMember
         End Get
@@ -367,7 +359,7 @@ Public Class ComboBox
     End Property
     Private _DisplayIndex As Integer
     <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Property DisplayIndex As Integer Implements DraroTro.Library.IControl.DisplayIndex
+    Public Property DisplayIndex As Integer Implements DraroTro.Library.IMenuItem.DisplayIndex
         Get
             Return _DisplayIndex
         End Get
@@ -460,12 +452,12 @@ Public Class ComboBox
     End Sub
     Private Sub txtCombo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles textBox.KeyDown
 
-        If e.KeyCode = Keys.Up Then
+        If e.KeyCode = Windows.Forms.Keys.Up Then
             comboList.ScrollSelect(ComboList.ScrollDirection.Up)
             ' Marking the key handled stops the text box from also acting on it.
             e.Handled = True
             UpdateTextFromHighlightedListBoxItem()
-        ElseIf e.KeyCode = Keys.Down Then
+        ElseIf e.KeyCode = Windows.Forms.Keys.Down Then
             ' Down on a closed drop-down first opens it with the full, unfiltered list.
             If _dropDownForm.Visible = False Then
                 FilterComboFromText("")
@@ -474,13 +466,13 @@ Public Class ComboBox
             comboList.ScrollSelect(ComboList.ScrollDirection.Down)
             e.Handled = True
             UpdateTextFromHighlightedListBoxItem()
-        ElseIf e.KeyCode = Keys.Enter Then
+        ElseIf e.KeyCode = Windows.Forms.Keys.Enter Then
             SelectCurrentItem()
-        ElseIf e.KeyCode = Keys.PageDown Then
+        ElseIf e.KeyCode = Windows.Forms.Keys.PageDown Then
             comboList.ScrollSelect(ComboList.ScrollDirection.PageDown)
             e.Handled = True
             UpdateTextFromHighlightedListBoxItem()
-        ElseIf e.KeyCode = Keys.PageUp Then
+        ElseIf e.KeyCode = Windows.Forms.Keys.PageUp Then
             comboList.ScrollSelect(ComboList.ScrollDirection.PageUp)
             e.Handled = True
             UpdateTextFromHighlightedListBoxItem()
@@ -816,7 +808,7 @@ lIgnore:
 
     End Function
     <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Function IsValid() As Boolean Implements DraroTro.Library.IControl.IsValid
+    Public Function IsValid() As Boolean
 
         ' Empty text fails unless nulls are allowed. ForceSelection also requires a highlighted
         ' list item.

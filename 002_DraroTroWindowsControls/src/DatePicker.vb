@@ -3,7 +3,7 @@ Imports DraroTro.Library.Extensions
 Imports DraroTro.Library.MyGraphics
 Imports DraroTro.Library.SharedFunctions
 Imports DraroTro.Library.Animation
-Imports DraroTro.Library.Styles.Colors
+Imports DraroTro.WindowsControls.Styles.Colors
 Imports DraroTro.WindowsControls.My.Resources
 
 ''' <summary>
@@ -318,9 +318,9 @@ Public Class DatePicker
 
     Private Sub _YearTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _YearTextBox.KeyDown
         ' Enter runs validation; Escape closes the editor and leaves the year unchanged.
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Windows.Forms.Keys.Enter Then
             YearTextBox.Validate()
-        ElseIf e.KeyCode = Keys.Escape Then
+        ElseIf e.KeyCode = Windows.Forms.Keys.Escape Then
             YearTextBox.Visible = False
         End If
     End Sub

@@ -8,12 +8,9 @@ Partial Public Class DateTimePicker
     Inherits BaseDropDownControl
     Implements DraroTro.Library.IControl
 
-    <ComVisible(True)> _
     Public Event DateChanged(ByVal sender As Object, ByVal NewDate As Date)
-    <ComVisible(True)> _
-    Public Event ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Implements DraroTro.Library.IControl.ValueChanged
+    Public Event ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
-    <ComVisible(True)> _
     Public Shadows Event Validating As EventHandler(Of ValidatingEventArgs) Implements DraroTro.Library.IControl.Validating
 
 #Region "Properties"
@@ -22,7 +19,7 @@ Partial Public Class DateTimePicker
     Private WithEvents textBox As TextBox
 
     <ComVisible(True)> _
-    Public Overloads Property Locked As Boolean
+    Public Overloads Property Locked As Boolean Implements DraroTro.Library.IControl.Locked
         Get
             Return txtDate.Locked
         End Get
@@ -32,7 +29,7 @@ Partial Public Class DateTimePicker
     End Property
 
     <ComVisible(True)> _
-    Public Overloads Property DockInFooter As Boolean
+    Public Overloads Property DockInFooter As Boolean Implements DraroTro.Library.IControl.DockInFooter
 
     <ComVisible(True)> _
     Public Property [Date]() As Date
@@ -77,7 +74,7 @@ Partial Public Class DateTimePicker
 
 
     <ComVisible(True)> _
-    Public Property LabelText() As String Implements DraroTro.Library.IControl.LabelText
+    Public Property LabelText() As String
 
     <ComVisible(True)> _
     Public Overrides Property Font As Font
@@ -102,6 +99,9 @@ Partial Public Class DateTimePicker
 
 #End Region
 
+    Private Shared DropDownArrowOffImage As System.Drawing.Bitmap
+    Private Shared DropDownArrowOnImage As System.Drawing.Bitmap
+
     ''' <summary>
     ''' Runs once, before any instance constructor copies these images into its own properties.
     ''' </summary>
@@ -114,14 +114,14 @@ Partial Public Class DateTimePicker
         ' The arrows step the date only when the whole text is selected; otherwise they move the
         ' caret as usual.
         If txtDate.TextBox.SelectionLength = Len(txtDate.Text) Then
-            If e.KeyCode = Keys.Up Then
+            If e.KeyCode = Windows.Forms.Keys.Up Then
                 ' At Date.MaxValue, AddDays(1) throws, and nothing in this handler catches it.
                 txtDate.Date = txtDate.Date.AddDays(1)
                 ' Reselecting keeps the whole text selected, so the next arrow press steps the
                 ' date again.
                 txtDate.TextBox.SelectAll()
                 e.SuppressKeyPress = True
-            ElseIf e.KeyCode = Keys.Down Then
+            ElseIf e.KeyCode = Windows.Forms.Keys.Down Then
                 txtDate.Date = txtDate.Date.AddDays(-1)
                 txtDate.TextBox.SelectAll()
                 e.SuppressKeyPress = True
@@ -190,7 +190,7 @@ Partial Public Class DateTimePicker
     End Sub
 
     <ComVisible(True)> _
-    Public Function IsValid() As Boolean Implements Library.IControl.IsValid
+    Public Function IsValid() As Boolean
         ' Only empty text fails, and only when AllowNullValue is False; any non-empty text passes
         ' this check.
         If AllowNullValue = False AndAlso textBox.Text = "" Then Return False

@@ -24,33 +24,25 @@ Imports DraroTro.Library.Animation
     Protected Const MaskTransitionTime As Integer = 150
 
     <Category("Behavior")>
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event OnOK As EventHandler
 
     <Category("Behavior")>
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event OnCancel As EventHandler
 
     <Category("Behavior")>
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event OnSave As EventHandler
 
     <Category("Behavior")>
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event OnYes As EventHandler
 
     <Category("Behavior")>
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event OnNo As EventHandler
 
     <Category("Behavior")>
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event OnButtonClick As EventHandler(Of ButtonClickEventArgs)
 
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event BeforeMask As EventHandler
 
-    <System.Runtime.InteropServices.ComVisible(True)>
     Public Event Unmasked As EventHandler
 
     Private picBusy As System.Windows.Forms.PictureBox
@@ -603,7 +595,7 @@ Imports DraroTro.Library.Animation
     Private Sub ControlKeyDown(sender As Object, e As KeyEventArgs)
         ' Enter in a captured text box clicks SaveButton, and PerformClick has no effect while
         ' that button is disabled.
-        If Not SaveButton Is Nothing AndAlso e.KeyCode = Keys.Enter Then
+        If Not SaveButton Is Nothing AndAlso e.KeyCode = Windows.Forms.Keys.Enter Then
             SaveButton.PerformClick()
         End If
     End Sub
@@ -769,19 +761,19 @@ Imports DraroTro.Library.Animation
             ' The events are raised directly instead of through PerformClick. They therefore
             ' fire whenever the button exists in the footer, whatever its Enabled or Visible
             ' state.
-            Case Keys.Escape
+            Case Windows.Forms.Keys.Escape
                 Dim btn = GetButton(Button.eButtonType.Cancel)
                 If Not btn Is Nothing Then
                     RaiseEvent OnCancel(btn, New EventArgs)
                     RaiseEvent OnButtonClick(btn, New ButtonClickEventArgs(btn.Action))
                 End If
-            Case Keys.Enter
+            Case Windows.Forms.Keys.Enter
                 Dim btn = GetButton(Button.eButtonType.Ok)
                 If Not btn Is Nothing Then
                     RaiseEvent OnOK(btn, New EventArgs)
                     RaiseEvent OnButtonClick(btn, New ButtonClickEventArgs(btn.Action))
                 End If
-            Case Keys.S
+            Case Windows.Forms.Keys.S
                 If e.Control Then
                     Dim btn = GetButton(Button.eButtonType.Save)
                     If Not btn Is Nothing Then
@@ -791,13 +783,13 @@ Imports DraroTro.Library.Animation
                 End If
             ' Y and N need no modifier key. Because KeyPreview is on, they fire even while a
             ' text field has focus.
-            Case Keys.Y
+            Case Windows.Forms.Keys.Y
                 Dim btn = GetButton(Button.eButtonType.Yes)
                 If Not btn Is Nothing Then
                     RaiseEvent OnYes(btn, New EventArgs)
                     RaiseEvent OnButtonClick(btn, New ButtonClickEventArgs(btn.Action))
                 End If
-            Case Keys.N
+            Case Windows.Forms.Keys.N
                 Dim btn = GetButton(Button.eButtonType.No)
                 If Not btn Is Nothing Then
                     RaiseEvent OnNo(btn, New EventArgs)
@@ -1467,14 +1459,14 @@ Imports DraroTro.Library.Animation
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
-    Public Function InputBox(ByVal Message As String, ByVal Title As String) As MessageForm.MessageResult
+    Public Function InputBox(ByVal Message As String, ByVal Title As String) As String
         Dim input As New InputBox(Message, Title)
         input.StartPosition = FormStartPosition.CenterParent
         input.ShowDialog(Me)
         ' Any result other than OK throws, so callers must catch the exception to detect a
-        ' cancel. Value must convert to Integer, or CType throws.
+        ' cancel.
         If input.Result = MessageForm.MessageResult.OK Then
-            Return CType(input.Value, Integer)
+            Return input.Value
         Else
             Throw New Exception("User cancelled")
         End If

@@ -7,7 +7,6 @@ Imports System.Web
 Public Class DraroTroTextBox
 Inherits System.Windows.Forms.TextBox
 
-<System.Runtime.InteropServices.ComVisible(True)> _
 Public Event TabKeyPressed As EventHandler
 
 Friend Property BackspacePressed() As Boolean
@@ -67,11 +66,11 @@ Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Mes
             ByVal keyData As System.Windows.Forms.Keys) As Boolean
     ' Cleared on every command key, so the flag only reflects the most recent key.
     Me.BackspacePressed = False
-    If keyData = Keys.Tab Then
+    If keyData = Windows.Forms.Keys.Tab Then
         RaiseEvent TabKeyPressed(Me, New EventArgs)
-    ElseIf keyData = (Keys.Shift Or Keys.Back Or Keys.Tab) Then
+    ElseIf keyData = (Windows.Forms.Keys.Shift Or Windows.Forms.Keys.Back Or Windows.Forms.Keys.Tab) Then
         RaiseEvent TabKeyPressed(Me, New EventArgs)
-    ElseIf keyData = Keys.Back And Me.IsComboBox Then
+    ElseIf keyData = Windows.Forms.Keys.Back And Me.IsComboBox Then
         Me.BackspacePressed = True
     End If
     ' Always passes the key on to the base handler, so raising the event does not stop Tab

@@ -32,16 +32,11 @@ Public Class ImageLabel
 
 #Region "Event declarations"
 
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event PaintBackground As EventHandler(Of PaintEventArgs)
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event Validating As EventHandler(Of ValidatingEventArgs) Implements IControl.Validating
-    <System.Runtime.InteropServices.ComVisible(True)> _
-    Public Event TextChanged As EventHandler Implements IControl.TextChanged
+    Public Event TextChanged As EventHandler
     Protected Event IsMouseHoverChanged As EventHandler
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event DisplayIndexChanged As EventHandler(Of IndexEventArgs) Implements IMenuItem.DisplayIndexChanged
-    <System.Runtime.InteropServices.ComVisible(True)> _
     Public Event MenuItemAnchorChanged As EventHandler Implements IMenuItem.MenuItemAnchorChanged
 
 #End Region
@@ -367,7 +362,7 @@ Public Class ImageLabel
     End Sub
 
     <System.Runtime.InteropServices.ComVisible(True)> _
-    Shadows Sub Focus()
+    Shadows Sub Focus() Implements IControl.Focus
         MyBase.Focus()
     End Sub
 

@@ -279,14 +279,14 @@ Public MustInherit Class MessageForm
     End Sub
 
     Private Sub MessageForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Windows.Forms.Keys.Enter Then
             If Not OKButton Is Nothing Then
                 ' Enter goes through ButtonClick so Result and Value are set just as for a mouse
                 ' click.
                 ButtonClick(OKButton, New EventArgs)
             End If
         End If
-        If e.KeyCode = Keys.Escape Then
+        If e.KeyCode = Windows.Forms.Keys.Escape Then
             ' Escape closes without touching Result, so it keeps its earlier value (-1 if no
             ' button was clicked).
             Me.Close()

@@ -38,12 +38,12 @@ Imports System.Runtime.InteropServices
     Public Event Validated As EventHandler(Of ValidationResultEventArgs)
     Public Event ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
     Public Event KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-    Public Shadows Event Validating As EventHandler(Of Library.ValidatingEventArgs)
+    Public Shadows Event Validating As EventHandler(Of Library.ValidatingEventArgs) Implements Library.IControl.Validating
     Public Shadows Event LostFocus As EventHandler
     Public Shadows Event GotFocus As EventHandler
     Private tempBackColor As Color = Color.White
     Private WithEvents ParentForm As Form
-    <ComVisible(True)> Public Property Locked As Boolean
+    <ComVisible(True)> Public Property Locked As Boolean Implements Library.IControl.Locked
     <ComVisible(True)> Public Property TotalAmount As Double
     Private Property Label As Label
     <ComVisible(True)> Public Property LabelText() As String
@@ -687,7 +687,7 @@ Imports System.Runtime.InteropServices
 
     End Sub
     Private Sub TextBox_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBox.KeyDown
-        If e.Control And e.KeyCode = Keys.A Then
+        If e.Control And e.KeyCode = Windows.Forms.Keys.A Then
             UnderlyingTextBox.SelectAll()
         End If
         RaiseEvent KeyDown(sender, e)
@@ -854,7 +854,7 @@ Imports System.Runtime.InteropServices
             ToolTip.Dispose()
         End If
     End Sub
-    <ComVisible(True)> Public Shadows Sub Focus()
+    <ComVisible(True)> Public Shadows Sub Focus() Implements Library.IControl.Focus
         UnderlyingTextBox.Focus()
     End Sub
     Private Function GetLabelText() As String

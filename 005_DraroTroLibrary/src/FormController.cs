@@ -77,7 +77,11 @@ namespace DraroTro.Library
             base.OnShown(e);
 
             if (FadeInOut && !DesignMode)
-                GetFader(FadeInDuration).FadeFormIn(false);
+            {
+                FormFader fader = GetFader(FadeInDuration);
+                fader.Wait = false;
+                fader.FadeFormIn(false);
+            }
         }
 
         protected override void OnFormClosing(FormClosingEventArgs e)

@@ -60,6 +60,8 @@ public class FormTests
             form.Controls.Add(label);
             form.Controls.Add(hidden);
             form.Show();
+            Assert.True(form.Opacity < 1);
+            PumpUntil(() => form.Opacity == 1);
             Assert.Equal(1.0, form.Opacity, 2);
 
             form.HideControls();

@@ -16,7 +16,7 @@ Namespace DHTMLEDLib
         ''' cross as VARIANTs, so value types are boxed into Object.
         ''' </summary>
         <MethodImpl(MethodImplOptions.InternalCall), ComVisible(True), DispId(2)> _
-        Function ExecCommand(<[In]()> ByVal cmdID As DHTMLEDITCMDID, <[In](), [Optional](), DefaultParameterValue(OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT)> ByVal cmdexecopt As OLECMDEXECOPT, <[In](), [Optional](), MarshalAs(UnmanagedType.Struct)> ByRef pInVar As Object) As <MarshalAs(UnmanagedType.Struct)> Object
+        Function ExecCommand(<[In]()> ByVal cmdID As DHTMLEDITCMDID, <[In]()> Optional ByVal cmdexecopt As OLECMDEXECOPT = OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT, <[In](), MarshalAs(UnmanagedType.Struct)> Optional ByRef pInVar As Object = Nothing) As <MarshalAs(UnmanagedType.Struct)> Object
         <MethodImpl(MethodImplOptions.InternalCall), ComVisible(True), DispId(3)> _
         Function QueryStatus(<[In]()> ByVal cmdID As DHTMLEDITCMDID) As DHTMLEDITCMDF
         ''' <summary>
@@ -90,11 +90,11 @@ Namespace DHTMLEDLib
         ''' fixes their vtable slot. Paths and optional flags pass ByRef as VARIANTs.
         ''' </summary>
         <MethodImpl(MethodImplOptions.InternalCall), ComVisible(True), DispId(1)> _
-        Sub LoadDocument(<[In](), MarshalAs(UnmanagedType.Struct)> ByRef pathIn As Object, <[In](), [Optional](), MarshalAs(UnmanagedType.Struct)> ByRef promptUser As Object)
+        Sub LoadDocument(<[In](), MarshalAs(UnmanagedType.Struct)> ByRef pathIn As Object, <[In](), MarshalAs(UnmanagedType.Struct)> Optional ByRef promptUser As Object = Nothing)
         <MethodImpl(MethodImplOptions.InternalCall), ComVisible(True), DispId(4)> _
-        Sub SaveDocument(<[In](), MarshalAs(UnmanagedType.Struct)> ByRef pathIn As Object, <[In](), [Optional](), MarshalAs(UnmanagedType.Struct)> ByRef promptUser As Object)
+        Sub SaveDocument(<[In](), MarshalAs(UnmanagedType.Struct)> ByRef pathIn As Object, <[In](), MarshalAs(UnmanagedType.Struct)> Optional ByRef promptUser As Object = Nothing)
         <MethodImpl(MethodImplOptions.InternalCall), ComVisible(True), DispId(28)> _
-        Sub PrintDocument(<[In](), [Optional](), MarshalAs(UnmanagedType.Struct)> ByRef withUI As Object)
+        Sub PrintDocument(<[In](), MarshalAs(UnmanagedType.Struct)> Optional ByRef withUI As Object = Nothing)
         <ComVisible(True), DispId(26)> _
         Property BrowseMode() As Boolean
     End Interface

@@ -17,6 +17,14 @@ Public Interface IDEInsertTableParam
 	<System.Runtime.InteropServices.DispId(5)> Property Caption() As String
 End Interface
 
+''' <summary>
+''' Coclass interface: New DEInsertTableParam creates DEInsertTableParamClass.
+''' </summary>
+<System.Runtime.InteropServices.ComImport(), System.Runtime.InteropServices.Guid("47B0DFC6-B7A3-11D1-ADC5-006008A5848C"), System.Runtime.InteropServices.CoClass(GetType(DEInsertTableParamClass))> _
+Public Interface DEInsertTableParam
+	Inherits IDEInsertTableParam
+End Interface
+
 '************************************************************
 ' IDEGetBlockFmtNamesParam
 '************************************************************
@@ -34,6 +42,22 @@ Public Interface IDEGetBlockFmtNamesParam
 	''' </summary>
 	<System.Runtime.InteropServices.TypeLibFunc(System.Runtime.InteropServices.TypeLibFuncFlags.FHidden), System.Runtime.InteropServices.DispId(1)> _
 	 Sub set_Names(<System.Runtime.InteropServices.In()> ByRef pVal As Object)
+End Interface
+
+''' <summary>
+''' Coclass interface: New DEGetBlockFmtNamesParam creates DEGetBlockFmtNamesParamClass.
+''' </summary>
+<System.Runtime.InteropServices.ComImport(), System.Runtime.InteropServices.Guid("8D91090D-B955-11D1-ADC5-006008A5848C"), System.Runtime.InteropServices.CoClass(GetType(DEGetBlockFmtNamesParamClass))> _
+Public Interface DEGetBlockFmtNamesParam
+	Inherits IDEGetBlockFmtNamesParam
+End Interface
+
+''' <summary>
+''' Coclass interface: New DHTMLEdit creates DHTMLEditClass.
+''' </summary>
+<System.Runtime.InteropServices.ComImport(), System.Runtime.InteropServices.Guid("CE04B591-2B1F-11D2-8D1E-00A0C959BC0A"), System.Runtime.InteropServices.CoClass(GetType(DHTMLEditClass))> _
+Public Interface DHTMLEdit
+	Inherits IDHTMLEdit, _DHTMLEditEvents_Event
 End Interface
 
 ''' <summary>
@@ -270,6 +294,75 @@ Public Class DHTMLEditClass
 	
 	<System.Runtime.InteropServices.DispId(32)> Public Overridable Sub Refresh() Implements IDHTMLEdit.Refresh
 		
+	End Sub
+	
+	''' <summary>
+	''' The _DHTMLEditEvents_Event pairs. Like the members above they never run here: the runtime
+	''' hands them to _DHTMLEditEvents_EventProvider.
+	''' </summary>
+	Public Overridable Sub add_DocumentComplete(ByVal value As _DHTMLEditEvents_DocumentCompleteEventHandler) Implements _DHTMLEditEvents_Event.add_DocumentComplete
+	End Sub
+	Public Overridable Sub remove_DocumentComplete(ByVal value As _DHTMLEditEvents_DocumentCompleteEventHandler) Implements _DHTMLEditEvents_Event.remove_DocumentComplete
+	End Sub
+	Public Overridable Sub add_DisplayChanged(ByVal value As _DHTMLEditEvents_DisplayChangedEventHandler) Implements _DHTMLEditEvents_Event.add_DisplayChanged
+	End Sub
+	Public Overridable Sub remove_DisplayChanged(ByVal value As _DHTMLEditEvents_DisplayChangedEventHandler) Implements _DHTMLEditEvents_Event.remove_DisplayChanged
+	End Sub
+	Public Overridable Sub add_ShowContextMenu(ByVal value As _DHTMLEditEvents_ShowContextMenuEventHandler) Implements _DHTMLEditEvents_Event.add_ShowContextMenu
+	End Sub
+	Public Overridable Sub remove_ShowContextMenu(ByVal value As _DHTMLEditEvents_ShowContextMenuEventHandler) Implements _DHTMLEditEvents_Event.remove_ShowContextMenu
+	End Sub
+	Public Overridable Sub add_ContextMenuAction(ByVal value As _DHTMLEditEvents_ContextMenuActionEventHandler) Implements _DHTMLEditEvents_Event.add_ContextMenuAction
+	End Sub
+	Public Overridable Sub remove_ContextMenuAction(ByVal value As _DHTMLEditEvents_ContextMenuActionEventHandler) Implements _DHTMLEditEvents_Event.remove_ContextMenuAction
+	End Sub
+	Public Overridable Sub add_onmousedown(ByVal value As _DHTMLEditEvents_onmousedownEventHandler) Implements _DHTMLEditEvents_Event.add_onmousedown
+	End Sub
+	Public Overridable Sub remove_onmousedown(ByVal value As _DHTMLEditEvents_onmousedownEventHandler) Implements _DHTMLEditEvents_Event.remove_onmousedown
+	End Sub
+	Public Overridable Sub add_onmousemove(ByVal value As _DHTMLEditEvents_onmousemoveEventHandler) Implements _DHTMLEditEvents_Event.add_onmousemove
+	End Sub
+	Public Overridable Sub remove_onmousemove(ByVal value As _DHTMLEditEvents_onmousemoveEventHandler) Implements _DHTMLEditEvents_Event.remove_onmousemove
+	End Sub
+	Public Overridable Sub add_onmouseup(ByVal value As _DHTMLEditEvents_onmouseupEventHandler) Implements _DHTMLEditEvents_Event.add_onmouseup
+	End Sub
+	Public Overridable Sub remove_onmouseup(ByVal value As _DHTMLEditEvents_onmouseupEventHandler) Implements _DHTMLEditEvents_Event.remove_onmouseup
+	End Sub
+	Public Overridable Sub add_onmouseout(ByVal value As _DHTMLEditEvents_onmouseoutEventHandler) Implements _DHTMLEditEvents_Event.add_onmouseout
+	End Sub
+	Public Overridable Sub remove_onmouseout(ByVal value As _DHTMLEditEvents_onmouseoutEventHandler) Implements _DHTMLEditEvents_Event.remove_onmouseout
+	End Sub
+	Public Overridable Sub add_onmouseover(ByVal value As _DHTMLEditEvents_onmouseoverEventHandler) Implements _DHTMLEditEvents_Event.add_onmouseover
+	End Sub
+	Public Overridable Sub remove_onmouseover(ByVal value As _DHTMLEditEvents_onmouseoverEventHandler) Implements _DHTMLEditEvents_Event.remove_onmouseover
+	End Sub
+	Public Overridable Sub add_onclick(ByVal value As _DHTMLEditEvents_onclickEventHandler) Implements _DHTMLEditEvents_Event.add_onclick
+	End Sub
+	Public Overridable Sub remove_onclick(ByVal value As _DHTMLEditEvents_onclickEventHandler) Implements _DHTMLEditEvents_Event.remove_onclick
+	End Sub
+	Public Overridable Sub add_ondblclick(ByVal value As _DHTMLEditEvents_ondblclickEventHandler) Implements _DHTMLEditEvents_Event.add_ondblclick
+	End Sub
+	Public Overridable Sub remove_ondblclick(ByVal value As _DHTMLEditEvents_ondblclickEventHandler) Implements _DHTMLEditEvents_Event.remove_ondblclick
+	End Sub
+	Public Overridable Sub add_onkeydown(ByVal value As _DHTMLEditEvents_onkeydownEventHandler) Implements _DHTMLEditEvents_Event.add_onkeydown
+	End Sub
+	Public Overridable Sub remove_onkeydown(ByVal value As _DHTMLEditEvents_onkeydownEventHandler) Implements _DHTMLEditEvents_Event.remove_onkeydown
+	End Sub
+	Public Overridable Sub add_onkeypress(ByVal value As _DHTMLEditEvents_onkeypressEventHandler) Implements _DHTMLEditEvents_Event.add_onkeypress
+	End Sub
+	Public Overridable Sub remove_onkeypress(ByVal value As _DHTMLEditEvents_onkeypressEventHandler) Implements _DHTMLEditEvents_Event.remove_onkeypress
+	End Sub
+	Public Overridable Sub add_onkeyup(ByVal value As _DHTMLEditEvents_onkeyupEventHandler) Implements _DHTMLEditEvents_Event.add_onkeyup
+	End Sub
+	Public Overridable Sub remove_onkeyup(ByVal value As _DHTMLEditEvents_onkeyupEventHandler) Implements _DHTMLEditEvents_Event.remove_onkeyup
+	End Sub
+	Public Overridable Sub add_onblur(ByVal value As _DHTMLEditEvents_onblurEventHandler) Implements _DHTMLEditEvents_Event.add_onblur
+	End Sub
+	Public Overridable Sub remove_onblur(ByVal value As _DHTMLEditEvents_onblurEventHandler) Implements _DHTMLEditEvents_Event.remove_onblur
+	End Sub
+	Public Overridable Sub add_onreadystatechange(ByVal value As _DHTMLEditEvents_onreadystatechangeEventHandler) Implements _DHTMLEditEvents_Event.add_onreadystatechange
+	End Sub
+	Public Overridable Sub remove_onreadystatechange(ByVal value As _DHTMLEditEvents_onreadystatechangeEventHandler) Implements _DHTMLEditEvents_Event.remove_onreadystatechange
 	End Sub
 End Class
 

@@ -501,6 +501,16 @@ Namespace My.Resources
         End Property
 
         '''<summary>
+        '''  Looks up a localized resource of type System.Byte[].
+        '''</summary>
+        Friend ReadOnly Property DraroTro_WindowsControls_CollapsiblePanel_Redist() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("DraroTro_WindowsControls_CollapsiblePanel_Redist", resourceCulture)
+                Return CType(obj, Byte())
+            End Get
+        End Property
+
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property dot() As System.Drawing.Bitmap
