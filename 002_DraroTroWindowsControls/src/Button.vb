@@ -172,6 +172,9 @@
         Me.Action = Action
     End Sub
 
+    ''' <summary>
+    ''' OtherButton is the name older designers give Custom.
+    ''' </summary>
     Enum eButtonType
         Ok
         Save
@@ -179,6 +182,7 @@
         No
         Cancel
         Custom
+        OtherButton = Custom
     End Enum
 
     ''' <summary>

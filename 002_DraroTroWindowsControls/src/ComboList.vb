@@ -57,8 +57,8 @@ Public Class ComboList
         <ComVisible(True)> Public Function Compare(ByVal item1 As Object, ByVal item2 As Object) As Integer Implements System.Collections.Generic.IComparer(Of Object).Compare
             Dim val1, val2 As String
 
-            val1 = GetProperty(item1, SortByField).ToString
-            val2 = GetProperty(item2, SortByField).ToString
+            val1 = SharedFunctions.GetProperty(item1, SortByField).ToString
+            val2 = SharedFunctions.GetProperty(item2, SortByField).ToString
             Return val1.CompareTo(val2)
         End Function
     End Class
@@ -367,9 +367,9 @@ Public Class ComboList
         ElseIf DataSourceType = eDataSourceType.List Then
             Dim item As Object = Items(e.Index)
             If item IsNot Nothing Then
-                tmpText = GetProperty(item, DisplayMember).ToString
+                tmpText = SharedFunctions.GetProperty(item, DisplayMember).ToString
 
-                If Not String.IsNullOrEmpty(ImageField) Then itmImage = CType(GetProperty(item, ImageField), Image)
+                If Not String.IsNullOrEmpty(ImageField) Then itmImage = CType(SharedFunctions.GetProperty(item, ImageField), Image)
 
             End If
         End If
@@ -565,8 +565,8 @@ Public Class ComboList
             If DataSourceType = eDataSourceType.List Then
 
                 For Each MyItem As Object In VisibleItems
-                    If GetProperty(MyItem, DisplayMember).ToString.Equals(Text, StringComparison.CurrentCultureIgnoreCase) Then
-                        SetSelectedValue(GetProperty(MyItem, ValueMember))
+                    If SharedFunctions.GetProperty(MyItem, DisplayMember).ToString.Equals(Text, StringComparison.CurrentCultureIgnoreCase) Then
+                        SetSelectedValue(SharedFunctions.GetProperty(MyItem, ValueMember))
                         Exit For
                     End If
                 Next
@@ -822,7 +822,7 @@ Public Class ComboList
                         TempList = Activator.CreateInstance(DataList.GetType)
 
                         For Each o As Object In DataList
-                            Dim s As String = GetProperty(o, DisplayMember).ToString
+                            Dim s As String = SharedFunctions.GetProperty(o, DisplayMember).ToString
                             If s.StartsWith(FilterText, StringComparison.CurrentCultureIgnoreCase) Then
                                 TempList.Add(o)
                             End If
@@ -838,7 +838,7 @@ Public Class ComboList
                     End If
 
                     If MyObject IsNot Nothing Then
-                        FirstFoundItem = New ListItem(GetProperty(MyObject, DisplayMember), GetProperty(MyObject, ValueMember))
+                        FirstFoundItem = New ListItem(SharedFunctions.GetProperty(MyObject, DisplayMember), SharedFunctions.GetProperty(MyObject, ValueMember))
                     End If
             End Select
         Catch ex As Exception
@@ -919,7 +919,7 @@ Public Class ComboList
             ElseIf DataSourceType = eDataSourceType.List Then
                 ' DataList includes the "display all" entry when it is shown.
                 For Each o As Object In DataList
-                    Dim s As String = GetProperty(o, DisplayMember).ToString
+                    Dim s As String = SharedFunctions.GetProperty(o, DisplayMember).ToString
                     Dim w As Integer = TextRenderer.MeasureText(s, Font, New Size(Int32.MaxValue, Int32.MaxValue), Windows.Forms.TextFormatFlags.NoPrefix).Width
 
                     If w > maxWidth Then maxWidth = w
@@ -981,8 +981,8 @@ Public Class ComboList
 
                 If item IsNot Nothing Then
                     Try
-                        MyItem.Text = GetProperty(item, DisplayMember).ToString
-                        MyItem.Value = GetProperty(item, ValueMember)
+                        MyItem.Text = SharedFunctions.GetProperty(item, DisplayMember).ToString
+                        MyItem.Value = SharedFunctions.GetProperty(item, ValueMember)
                     Catch ex As Exception
                     End Try
                     If ShowDisplayAllItem AndAlso index = 0 Then MyItem.Text = DisplayAllText
@@ -1019,7 +1019,7 @@ Public Class ComboList
                     item = CType(DataList(index), Object)
                 End If
 
-                Return GetProperty(item, ValueMember)
+                Return SharedFunctions.GetProperty(item, ValueMember)
 
 
         End Select

@@ -200,7 +200,7 @@ Public Class ComboBox
         End Set
     End Property
     <System.Runtime.InteropServices.ComVisible(True)> _
-    Public ReadOnly Property VisibleItems As System.Data.DataTable
+    Public ReadOnly Property VisibleItems As Object
         Get
             Return comboList.VisibleItems
         End Get
@@ -557,7 +557,7 @@ lIgnore:
             ElseIf Me.DataSourceType = eDataSourceType.List Then
                 ' For list sources this match uses case-sensitive Equals, while GetValueFromText
                 ' ignores case.
-                Dim lList As System.Collections.IList = (From Item In DataList Where GetProperty(Item, Me.DisplayMember).ToString.Equals(Me.Text)).ToList
+                Dim lList As System.Collections.IList = (From Item In DataList Where SharedFunctions.GetProperty(Item, Me.DisplayMember).ToString.Equals(Me.Text)).ToList
 
                 If lList.Count = 0 Then
                     e.ErrorText = ErrorText
@@ -794,12 +794,12 @@ lIgnore:
 
 
             For Each bItem As Object In DataList
-                Dim strDisplay As String = GetProperty(bItem, DisplayMember).ToString
+                Dim strDisplay As String = SharedFunctions.GetProperty(bItem, DisplayMember).ToString
 
                 ' For list sources, the first item whose display text matches ignoring case wins.
                 If strDisplay.Equals(Text, StringComparison.InvariantCultureIgnoreCase) Then
                     If String.IsNullOrEmpty(ValueMember) Then Return bItem
-                    Return GetProperty(bItem, ValueMember)
+                    Return SharedFunctions.GetProperty(bItem, ValueMember)
                 End If
             Next
 

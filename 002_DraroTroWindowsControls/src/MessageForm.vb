@@ -34,6 +34,8 @@ Public MustInherit Class MessageForm
         <System.Runtime.InteropServices.ComVisible(True)> Exclamation
         <System.Runtime.InteropServices.ComVisible(True)> Question
         <System.Runtime.InteropServices.ComVisible(True)> Input
+        ''' <summary>An error is shown as an exclamation.</summary>
+        <System.Runtime.InteropServices.ComVisible(True)> [Error] = Exclamation
     End Enum
 
     Private _MessageBoxType As eMessageBoxType = eMessageBoxType.Information

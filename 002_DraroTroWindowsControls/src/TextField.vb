@@ -17,12 +17,21 @@ Imports System.Runtime.InteropServices
         ComboBox = 1
         DateTimePicker = 2
     End Enum
+    ''' <summary>
+    ''' None and Default are the names older designers give Normal.
+    ''' </summary>
     <ComVisible(True)> Public Enum eCase
         <ComVisible(True)> Normal = 0
         <ComVisible(True)> Lower = 1
         <ComVisible(True)> Upper = 2
         <ComVisible(True)> Proper = 3
+        <ComVisible(True)> None = Normal
+        <ComVisible(True)> [Default] = Normal
     End Enum
+    ''' <summary>
+    ''' Normal, None and General are the names older designers give Text, Numeric and
+    ''' wholenumber those of Number.
+    ''' </summary>
     <ComVisible(True)> Public Enum eFieldType
         <ComVisible(True)> Text = 0
         <ComVisible(True)> Number = 1
@@ -30,6 +39,11 @@ Imports System.Runtime.InteropServices
         <ComVisible(True)> [Date] = 3
         <ComVisible(True)> Currency = 4
         <ComVisible(True)> Percentage = 5
+        <ComVisible(True)> Normal = Text
+        <ComVisible(True)> None = Text
+        <ComVisible(True)> General = Text
+        <ComVisible(True)> Numeric = Number
+        <ComVisible(True)> wholenumber = Number
     End Enum
     ''' <summary>
     ''' The Shadows events are re-raised from the inner box handlers below.

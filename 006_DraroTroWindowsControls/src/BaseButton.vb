@@ -432,6 +432,13 @@ Imports DraroTro.Library
         Hover = 2
     End Enum
 
+    ''' <summary>
+    ''' Actions a button reports in its Click, as designers set Action; Click is the plain one.
+    ''' </summary>
+    Public Enum eButtonAction As Integer
+        Click = 0
+    End Enum
+
 #End Region
 
 End Class
