@@ -2,7 +2,7 @@ Imports DraroTro.Library
 Imports DraroTro.WindowsControls
 
 Namespace DraroTro.WindowsControls
-Friend Class ColumnPickerForm : Inherits System.Windows.Forms.Form
+Public Class ColumnPickerForm : Inherits System.Windows.Forms.Form
 
 	Protected Overrides ReadOnly Property CreateParams() As CreateParams
 		Get

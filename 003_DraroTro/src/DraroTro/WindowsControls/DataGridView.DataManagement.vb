@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 
 Namespace DraroTro.WindowsControls
-    Partial Friend Class DataGridView
+    Partial Public Class DataGridView
 
         Public Delegate Sub DataLoadedEventHandler(ByVal sender As Object, ByVal e As Library.DataEventArgs)
         Public Event DataLoaded As DataLoadedEventHandler

@@ -1,5 +1,5 @@
 Namespace DraroTro.WindowsControls
-    Partial Friend Class DataGridView
+    Partial Public Class DataGridView
         ''' <summary>
         ''' Exact, case-sensitive match on the group value string.
         ''' </summary>

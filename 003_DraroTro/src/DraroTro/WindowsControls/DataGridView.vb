@@ -6,7 +6,7 @@ Namespace DraroTro.WindowsControls
     ''' with the caption in the top half and the row's own data in the bottom half.
     ''' </summary>
     <ToolboxBitmap(GetType(DataGridView), "DataGridView.bmp")>
-    Friend Class DataGridView
+    Public Class DataGridView
         Inherits System.Windows.Forms.DataGridView
         Public Delegate Sub CellLinkClickedEventHandler(ByVal sender As Object, ByVal e As CellLinkEventArgs)
         Public Event CellLinkClicked As CellLinkClickedEventHandler

@@ -372,7 +372,7 @@ Public Class HTMLEditor
                     HtmlDocument.execCommand("cut", False, "")
                 Case DraroTro.WindowsControls.HtmlToolImages.eIconName.paste
                     ' The clipboard data object is passed as the value of the paste command.
-                    HtmlDocument.execCommand("paste", False, My.Computer.Clipboard.GetDataObject)
+                    HtmlDocument.execCommand("paste", False, Global.My.Computer.Clipboard.GetDataObject)
 
                 Case DraroTro.WindowsControls.HtmlToolImages.eIconName.bold
                     ' For a Control or Unknown selection, GetSelectedElement may be Nothing.
@@ -755,7 +755,7 @@ L0:
     Private Sub SetComboValue(ByVal ComboBox As String, ByVal Value As Object)
         Try
             Dim c As ToolstripFontComboBox = CToolStrip1.Items(ComboBox)
-            Dim cb As ComboBox = c.ComboBox
+            Dim cb As Windows.Forms.ComboBox = c.ComboBox
             c.EnableEvent(False)
             cb.Text = Value
             c.EnableEvent(True)

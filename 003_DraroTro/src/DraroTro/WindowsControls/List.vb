@@ -2,7 +2,7 @@ Imports DraroTro.Library
 
 Namespace DraroTro.WindowsControls
 <System.Drawing.ToolboxBitmap(GetType(List), "List.bmp")> _
-Class List
+Public Class List
     Inherits System.Windows.Forms.UserControl
     Implements Library.IControl
 
@@ -1535,11 +1535,11 @@ Class List
 
 #Region " Overrides "
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        If keyData = Keys.Up Then
+        If keyData = Windows.Forms.Keys.Up Then
             SelectedIndex -= 1
-        ElseIf keyData = Keys.Down Then
+        ElseIf keyData = Windows.Forms.Keys.Down Then
             SelectedIndex += 1
-        ElseIf keyData = Keys.Space Then
+        ElseIf keyData = Windows.Forms.Keys.Space Then
             ' Toggle the checkbox for the selected index
             If SelectedIndex >= 0 Then
                 ' Space toggles the check directly without raising Validating.

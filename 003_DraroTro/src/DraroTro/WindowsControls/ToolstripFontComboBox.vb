@@ -22,7 +22,7 @@ Public Class ToolstripFontComboBox
 	''' Held WithEvents so the Handles clauses bind to the hosted ComboBox, which the constructor
 	''' assigns.
 	''' </summary>
-	WithEvents Combo As ComboBox
+	WithEvents Combo As Windows.Forms.ComboBox
 	Public Property CustomDrawFonts As Boolean
 		Get
 			Return _CustomDrawFonts

@@ -120,7 +120,7 @@ Friend Class frmCells
 	End Sub
 
 	Private Sub frmCells_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-		If e.KeyCode = Keys.Escape Then
+		If e.KeyCode = Windows.Forms.Keys.Escape Then
 			Me.ParentForm.Close()
 		End If
 	End Sub

@@ -46,7 +46,7 @@ Partial Class frmInsertImage
         Me.txtSrc.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.txtSrc.Case = DraroTro.WindowsControls.TextField.eCase.None
         Me.txtSrc.CurrencySymbol = Global.Microsoft.VisualBasic.ChrW(163)
-        Me.txtSrc.Date = New Date(0,Long)
+        Me.txtSrc.Date = New Date(0L)
         Me.txtSrc.Dock = System.Windows.Forms.DockStyle.None
         Me.txtSrc.FieldType = DraroTro.WindowsControls.TextField.eFieldType.None
         Me.txtSrc.Location = New System.Drawing.Point(94, 36)
@@ -66,7 +66,7 @@ Partial Class frmInsertImage
         Me.txtAlternateText.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.txtAlternateText.Case = DraroTro.WindowsControls.TextField.eCase.None
         Me.txtAlternateText.CurrencySymbol = Global.Microsoft.VisualBasic.ChrW(163)
-        Me.txtAlternateText.Date = New Date(0,Long)
+        Me.txtAlternateText.Date = New Date(0L)
         Me.txtAlternateText.Dock = System.Windows.Forms.DockStyle.None
         Me.txtAlternateText.FieldType = DraroTro.WindowsControls.TextField.eFieldType.None
         Me.txtAlternateText.Location = New System.Drawing.Point(94, 63)
@@ -96,7 +96,7 @@ Partial Class frmInsertImage
         Me.txtWidth.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.txtWidth.Case = DraroTro.WindowsControls.TextField.eCase.None
         Me.txtWidth.CurrencySymbol = Global.Microsoft.VisualBasic.ChrW(163)
-        Me.txtWidth.Date = New Date(0,Long)
+        Me.txtWidth.Date = New Date(0L)
         Me.txtWidth.Dock = System.Windows.Forms.DockStyle.None
         Me.txtWidth.Enabled = false
         Me.txtWidth.FieldType = DraroTro.WindowsControls.TextField.eFieldType.Numeric
@@ -161,7 +161,7 @@ Partial Class frmInsertImage
         Me.txtHeight.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.txtHeight.Case = DraroTro.WindowsControls.TextField.eCase.None
         Me.txtHeight.CurrencySymbol = Global.Microsoft.VisualBasic.ChrW(163)
-        Me.txtHeight.Date = New Date(0,Long)
+        Me.txtHeight.Date = New Date(0L)
         Me.txtHeight.Dock = System.Windows.Forms.DockStyle.None
         Me.txtHeight.Enabled = false
         Me.txtHeight.FieldType = DraroTro.WindowsControls.TextField.eFieldType.Numeric

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace My.Resources
+Namespace Global.DraroTro.WindowsControls.My.Resources
     
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "2.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
