@@ -14,7 +14,7 @@ Public Class Appointment
             ElseIf app1.EndTime <> app2.EndTime Then
                 Return app1.EndTime.CompareTo(app2.EndTime)
             ElseIf app1.Description <> app2.Description Then
-                Return app1.Description.CompareTo(app2.Description)
+                Return String.Compare(app1.Description, app2.Description)
             ElseIf app1.Id <> app2.Id Then
                 Return app1.Id.CompareTo(app2.Id)
             Else

@@ -13,7 +13,7 @@ Public MustInherit Class BaseCalendarControl
     <Flags()>
     <ComVisible(True)>
     Public Enum eWeekDay
-        <ComVisible(True)> Monday = 0
+        <ComVisible(True)> Monday = 64
         <ComVisible(True)> Tuesday = 1
         <ComVisible(True)> Wednesday = 2
         <ComVisible(True)> Thursday = 4

@@ -196,6 +196,15 @@ Public Class DatePicker
 
     End Sub
 
+    ''' <summary>
+    ''' Captures the days on screen before any click handler changes the month, so the slide that the
+    ''' click starts (or the year editor it opens) moves these days out.
+    ''' </summary>
+    Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+        CaptureDaysImage()
+        MyBase.OnMouseDown(e)
+    End Sub
+
     Private Sub DatePicker_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
         NavLeftOn = False
         NavRightOn = False
@@ -319,7 +328,7 @@ Public Class DatePicker
     Private Sub _YearTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _YearTextBox.KeyDown
         ' Enter runs validation; Escape closes the editor and leaves the year unchanged.
         If e.KeyCode = Windows.Forms.Keys.Enter Then
-            YearTextBox.Validate()
+            YearTextBox.ValidateChildren()
         ElseIf e.KeyCode = Windows.Forms.Keys.Escape Then
             YearTextBox.Visible = False
         End If
@@ -956,10 +965,6 @@ Public Class DatePicker
             AddHandler ScrollAnimator.AnimationComplete, AddressOf Me.ScrollComplete
 
         End If
-
-        ' Captures before ScrollAmount changes, so the picture holds what is on screen now and
-        ' becomes the outgoing image.
-        CaptureDaysImage()
 
         Select Case navigateDirection
             Case eNavigateDirection.Backwards

@@ -78,6 +78,8 @@ namespace DraroTro.Library
                 form.Shown += new EventHandler(parentForm_Shown);
                 form.Load += new EventHandler(parentForm_Load);
             }
+            else if (((Control)sender).Parent != null)
+                ((Control)sender).Parent.ParentChanged += new EventHandler(sender_ParentChanged);
         }
 
         private void parentForm_Load(object sender, EventArgs e)
@@ -120,6 +122,8 @@ namespace DraroTro.Library
 
         private void CheckLicense()
         {
+            Licensing.OnSuccess -= new EventHandler(Licensing_OnSuccess);
+            Licensing.OnError -= new EventHandler<ExceptionEventArgs>(Licensing_OnError);
             Licensing.OnSuccess +=new EventHandler(Licensing_OnSuccess);
             Licensing.OnError +=new EventHandler<ExceptionEventArgs>(Licensing_OnError);
             Licensing.CheckLicenseAsync(ProductName);

@@ -22,9 +22,12 @@ public class LicenseTests
         {
             using (var form = new Form())
             {
+                // The control joins a container before the container joins the form.
                 var control = new Panel();
+                var container = new Panel();
                 new LicenseMonitor(control, Product, new byte[] { 1 }, "Redist.zip");
-                form.Controls.Add(control);
+                container.Controls.Add(control);
+                form.Controls.Add(container);
                 form.Show();
                 var watch = Stopwatch.StartNew();
                 while (error == null && watch.ElapsedMilliseconds < 5000)
