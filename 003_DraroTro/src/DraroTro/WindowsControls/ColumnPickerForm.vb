@@ -72,9 +72,10 @@ Public Class ColumnPickerForm : Inherits System.Windows.Forms.Form
 	End Sub
 
 	Private Sub groupByCombo_ItemSelected(ByVal sender As Object, ByVal e As ComboBoxItemArgs) Handles groupByCombo.ItemSelected
-		' Empty text means no column was picked, so nothing is grouped and the form stays open.
+		' Empty text means no column was picked, so nothing is grouped and the form stays open. The
+		' combo shows header texts; its value is the column name that GroupBy takes.
 		If groupByCombo.Text <> String.Empty Then
-			parentDataGridView.GroupBy(groupByCombo.Text)
+			parentDataGridView.GroupBy(groupByCombo.Value)
 			Me.Close()
 		End If
 	End Sub
@@ -112,10 +113,11 @@ Public Class ColumnPickerForm : Inherits System.Windows.Forms.Form
 			item.Checked = col.Visible
 		Next
 
+		groupByCombo.ValueMember = "Name"
 		groupByCombo.DisplayMember = "HeaderText"
 		groupByCombo.DataSource = Me.columns
 		If Not String.IsNullOrEmpty(parentDataGridView.GroupByColumn) Then
-			groupByCombo.Text = parentDataGridView.GroupByColumn
+			groupByCombo.Value = parentDataGridView.GroupByColumn
 		End If
 
 		Me.Width = columnsList.GetTotalWidth

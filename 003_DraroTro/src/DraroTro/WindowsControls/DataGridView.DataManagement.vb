@@ -118,7 +118,6 @@ Namespace DraroTro.WindowsControls
         Private Sub DataGridView_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles Me.DataError
             ' Cancels the failed action so the base grid does not report the error itself.
             e.Cancel = True
-            If Not ShowCellErrors Then Return
             Dim errorMessage As String = ""
             If e.Exception IsNot Nothing Then errorMessage = e.Exception.Message
             ShowError(e.RowIndex, e.ColumnIndex, GetDataError(e.ColumnIndex), errorMessage)
@@ -267,7 +266,9 @@ Namespace DraroTro.WindowsControls
             ' Passing the same instance again does nothing.
             If DataSource Is value Then Exit Sub
             ' Columns are removed before BeforeDataSourceChanged. Nothing leaves the grid with no
-            ' columns.
+            ' columns. The current cell is left first: Mono's grid fails to clear the columns of
+            ' bound rows while a cell is current.
+            CurrentCell = Nothing
             Columns.Clear()
             DataSourceHasChanged = True
             RaiseEvent BeforeDataSourceChanged(Me, New Library.DataEventArgs(value))
@@ -339,6 +340,8 @@ Namespace DraroTro.WindowsControls
                 ' Name and DataPropertyName are both the source column name; the header uses the
                 ' label.
                 newColumn.DataPropertyName = displayName
+                ' The painting and editing read the column's type; Mono's binding does not set it.
+                newColumn.ValueType = colInfo.DataType
                 Columns.Add(newColumn)
 
                 ' Runs after Columns.Add, so the split label replaces the header set above.
@@ -361,6 +364,7 @@ Namespace DraroTro.WindowsControls
             'update the column width to fit the new data
             DataSourceHasChanged = True
 
+            RemoveHandler MyBase.SelectionChanged, AddressOf DataGridView_SelectionChanged
             AddHandler MyBase.SelectionChanged, AddressOf DataGridView_SelectionChanged
             Dim args As New Library.DataEventArgs
             args.DataSource = value

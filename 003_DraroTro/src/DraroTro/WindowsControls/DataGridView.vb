@@ -949,6 +949,7 @@ Namespace DraroTro.WindowsControls
             SelectionMode = DataGridViewSelectionMode.FullRowSelect
             MultiSelect = False
             EditMode = DataGridViewEditMode.EditOnEnter
+            GridMode = eGridMode.Normal
             ShowBorder = True
             DefaultCellStyle.SelectionBackColor = Styles.Colors.DefaultSelectedTopColor
             CellBorderStyle = DataGridViewCellBorderStyle.None

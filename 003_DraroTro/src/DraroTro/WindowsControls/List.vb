@@ -328,7 +328,7 @@ Public Class List
             Else
                 If TypeOf value Is DataTable Then
                     SelectItemsByValue(DirectCast(value, DataTable))
-                ElseIf value.GetType.IsAssignableFrom(GetType(IList)) Then
+                ElseIf GetType(IList).IsAssignableFrom(value.GetType) Then
                     SelectItemsByValue(DirectCast(value, List(Of Object)))
                 Else
                     SelectItemByValue(value)
@@ -419,7 +419,8 @@ Public Class List
             If SelectedIndex < 0 Then
                 Return Nothing
             Else
-                Return VisibleItems(SelectedIndex)
+                ' SelectedIndex is the item's Index, its position in Items, also while filtered.
+                Return Items(SelectedIndex)
             End If
         End Get
     End Property
@@ -1123,6 +1124,14 @@ Public Class List
     Public Sub Sort()
         Dim SortedItems As List(Of ListItem) = (From i In Items Order By i.Text Select i).ToList
         _Items = SortedItems
+        ' Selection and the keys use Index as the position in Items. A bound list keeps each
+        ' item's Index, because it is the item's row in the source.
+        If DataSource Is Nothing Then
+            For Index As Integer = 0 To _Items.Count - 1
+                _Items(Index).Index = Index
+            Next
+        End If
+        Render()
     End Sub
 
     Public Sub Filter(ByVal FilterText As String)
