@@ -238,12 +238,12 @@ Public Class HTMLEditor
 
 
     ''' <summary>
-    ''' Runs after each load. The HasChanges baseline is taken from what the control reports after
-    ''' loading, before the default style sheet is applied.
+    ''' Runs after each load. The stored style sheet is applied, then the HasChanges baseline is
+    ''' taken from what the control reports.
     ''' </summary>
     Private Sub Web1_DocumentComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles Web1.DocumentComplete
+        SetStyleSheet(CssText)
         _originalHtml = Web1.DocumentHTML
-        SetStyleSheet(My.Resources.defaultstyle)
 
         ' Only NewDocument sets this flag. Loads through LoadHtml therefore do not schedule a
         ' toolbar refresh here.
@@ -568,15 +568,14 @@ Public Class HTMLEditor
                 Case DraroTro.WindowsControls.HtmlToolImages.eIconName.image
                     InsertImage()
                 Case DraroTro.WindowsControls.HtmlToolImages.eIconName.div
-                    ' showUI is True, so MSHTML may show its own prompt for these insert commands,
-                    ' and likewise for CreateLink.
+                    ' showUI is True, so MSHTML may show its own prompt for these insert commands.
                     HtmlDocument.execCommand("InsertFieldSet", True, "")
 
                 Case DraroTro.WindowsControls.HtmlToolImages.eIconName.hr
                     HtmlDocument.execCommand("InsertHorizontalRule", True, "")
 
                 Case DraroTro.WindowsControls.HtmlToolImages.eIconName.link
-                    HtmlDocument.execCommand("CreateLink", True, "")
+                    InsertLink()
                 Case DraroTro.WindowsControls.HtmlToolImages.eIconName.removelink
                     HtmlDocument.execCommand("Unlink", False, "")
 
@@ -703,12 +702,14 @@ L0:
 #Region "ShowCode / Design"
 
     ''' <summary>
-    ''' Source is regenerated from the live document each time the code view is opened.
+    ''' Source is regenerated from the live document each time the code view is opened; only
+    ''' edits made after that count as changed code.
     ''' </summary>
     Private Sub ShowCode()
         SplitH.Panel1Collapsed = False
         SplitH.Panel2Collapsed = True
         txtSource.Text = GetHTML()
+        _manualCodeChanged = False
     End Sub
 
     ''' <summary>

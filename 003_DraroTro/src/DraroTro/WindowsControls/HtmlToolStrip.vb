@@ -48,8 +48,12 @@ Public Class HtmlToolStrip
 	Friend Sub SubButtonClick(ByVal Button As cToolStripButton)
 		RaiseEvent ButtonClick(Button.ToolbarImage, "")
 	End Sub
+	''' <summary>
+	''' A picked row is sent as its displayed text: Mono's hosted combo sets Text to the row's
+	''' ToString after a pick.
+	''' </summary>
 	Friend Sub SubComboChange(ByVal Combo As ToolstripFontComboBox)
-		RaiseEvent ButtonClick(Combo.ToolbarImage, Combo.Text)
+		RaiseEvent ButtonClick(Combo.ToolbarImage, If(Combo.SelectedIndex >= 0, Combo.ComboBox.GetItemText(Combo.SelectedItem), Combo.Text))
 	End Sub
 	Public Sub AddButton(ByVal Button As HtmlToolImages.eIconName, Optional ByVal ToolTipText As String = "")
 		Dim cToolBarButton As New cToolStripButton
