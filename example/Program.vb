@@ -7,7 +7,10 @@ Public Module Program
 
     Public Sub Main()
         Application.EnableVisualStyles()
-        Application.Run(New MainForm)
+        ' A started Word lets the editor import .doc files.
+        Using word As New DraroTro.Components.Word
+            Application.Run(New MainForm)
+        End Using
     End Sub
 
 End Module
@@ -30,15 +33,18 @@ Public Class MainForm
     Private ReadOnly grid As New DraroTro.WindowsControls.DataGridView With {.AllowUserToSelectColumns = True, .Location = New Point(200, 10), .Size = New Size(460, 310)}
     Private ReadOnly pickLanguage As New DraroTro.WindowsControls.Button With {.Text = "Language", .Location = New Point(10, 325)}
 
+    Private ReadOnly editor As New DraroTro.WindowsControls.HTMLEditor With {.Dock = DockStyle.Fill}
+
     Public Sub New()
         Text = "DraroTro controls"
-        Size = New Size(720, 520)
+        Size = New Size(860, 600)
         Buttons = eButtons.OKCancel
 
         Dim tabs As New TabControl With {.Dock = DockStyle.Fill}
         Dim controlsPage As New TabPage("Controls") With {.BackColor = Color.White}
         Dim listsPage As New TabPage("Lists") With {.BackColor = Color.White}
-        tabs.TabPages.AddRange(New TabPage() {controlsPage, listsPage})
+        Dim editorPage As New TabPage("Editor") With {.BackColor = Color.White}
+        tabs.TabPages.AddRange(New TabPage() {controlsPage, listsPage, editorPage})
         Controls.Add(tabs)
 
         people.DisplayMember = "First Name"
@@ -54,6 +60,9 @@ Public Class MainForm
         listsPage.Controls.AddRange(New Control() {filter, checkedPeople, grid, pickLanguage})
         grid.SetDataSource(Functions.GetSampleData())
         grid.GroupBy("City")
+
+        editorPage.Controls.Add(editor)
+        editor.LoadHtml("<p>Hello from the <b>HTML editor</b>.</p>")
 
         AddHandler filter.TextChanged, Sub() checkedPeople.Filter(filter.Text)
         AddHandler showMessage.Click, Sub() ShowInfo("Hello " & name.Text)
