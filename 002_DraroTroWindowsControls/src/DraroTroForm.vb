@@ -188,6 +188,10 @@ Imports DraroTro.Library.Animation
         <System.Runtime.InteropServices.ComVisibleAttribute(True)>
         Set(ByVal value As Boolean)
             _IsDialog = value
+            If IsDialog Then
+                Me.MinimizeBox = False
+                Me.MaximizeBox = False
+            End If
         End Set
     End Property
 
@@ -214,6 +218,7 @@ Imports DraroTro.Library.Animation
         <System.Runtime.InteropServices.ComVisibleAttribute(True)>
         Set(ByVal value As FlowDirection)
             _FooterFlowDirection = value
+            footerButtons.FlowDirection = value
         End Set
     End Property
 
@@ -379,6 +384,7 @@ Imports DraroTro.Library.Animation
         <System.Runtime.InteropServices.ComVisibleAttribute(True)>
         Set(ByVal value As Color)
             _FormBodycolor = value
+            Me.BackColor = value
         End Set
     End Property
 
@@ -899,8 +905,6 @@ Imports DraroTro.Library.Animation
         ' border is switched off.
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
 
-        ' Field initializers run before this constructor body, so FormBodyColor here is always
-        ' its default value.
         Me.BackColor = FormBodyColor
         Me.Font = New Drawing.Font("Tahoma", 8.0!, FontStyle.Regular)
         Me.ForeColor = Styles.Colors.BlueStealDeep
@@ -916,13 +920,6 @@ Imports DraroTro.Library.Animation
         Me.FadeInDuration = 150
         Me.FadeOutDuration = 150
         Me.FadeInOut = True
-
-        ' This runs inside the constructor, before any caller can set IsDialog, so it sees the
-        ' field initializer value.
-        If IsDialog Then
-            Me.MinimizeBox = False
-            Me.MaximizeBox = False
-        End If
 
         ' The order matters. The busy picture, the status label and footerButtons are added
         ' only when footer already exists, and AddFooterButtons reads footer.Padding.
@@ -1176,8 +1173,6 @@ Imports DraroTro.Library.Animation
         ' Set the padding to 0
         footerButtons.Padding = New Padding(0, 0, 0, 0)
 
-        ' FooterFlowDirection is read only once, here. Changing the property later does not
-        ' affect footerButtons.
         footerButtons.FlowDirection = FooterFlowDirection
 
         If Not footer Is Nothing Then footer.Controls.Add(footerButtons)
@@ -1301,9 +1296,9 @@ Imports DraroTro.Library.Animation
 
         ' Adjust height
         If bottomCtrl Is Nothing Then Return
-        ' Example: with a title bar 26 pixels high and a control at Y 300 that is 20 high with
-        ' a margin of 3 + 3, Height = 3 + 26 + 300 + 20 + 6 = 355.
-        Me.Height = BorderThickness + TitleBarRectangle.Height + bottomCtrl.Location.Y + bottomCtrl.Height + bottomCtrl.Margin.Size.Height
+        ' The footer starts just below the control's bottom margin. Example: a control at Y 300
+        ' that is 20 high with a bottom margin of 3 gives Height = 300 + 20 + 3 + 38 + 3 + 2 = 366.
+        Me.Height = bottomCtrl.Bottom + bottomCtrl.Margin.Bottom + FooterHeight + BorderThickness + 2
     End Sub
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>

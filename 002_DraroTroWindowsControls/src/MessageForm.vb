@@ -187,9 +187,11 @@ Public MustInherit Class MessageForm
 
     ''' <summary> Removes all buttons from the message box </summary>
     Private Sub ClearButtons()
-        For Each Control As Control In Me.Controls
-            If TypeOf Control Is Button Then Me.Controls.Remove(Control)
-        Next
+        ' Docked buttons sit in the footer, where each message button is of the Custom type.
+        Do While Not GetButton(Button.eButtonType.Custom) Is Nothing
+            GetButton(Button.eButtonType.Custom).Dispose()
+        Loop
+        Me.OKButton = Nothing
     End Sub
 
     ''' <summary> Loads the correct buttons onto the message box </summary>

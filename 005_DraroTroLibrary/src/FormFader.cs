@@ -65,11 +65,10 @@ namespace DraroTro.Library
 
             if (Wait)
             {
+                // No messages are pumped meanwhile: the opacity shows without a repaint, and on
+                // Mono a repaint nested in the form's own event can hang in X11.
                 while (NextStep(step))
-                {
-                    Application.DoEvents();
                     Thread.Sleep(interval);
-                }
                 complete();
                 return;
             }
