@@ -356,9 +356,9 @@ Imports DraroTro.Library.Extensions
         DisableParentKeyPreview()
         AddHandler DropDownForm.FormClosed, AddressOf DropDownForm_Closed
         DropDownForm.Show()
-        ' Takes focus back, and GotFocus passes it on to the text box, so typing carries on while
-        ' the list is shown.
-        Me.Focus()
+        ' Takes focus back to the text box, so typing carries on while the list is shown. Focusing
+        ' the control itself would make Mono validate the text box, which hides the list again.
+        underlyingTextBox.Focus()
     End Sub
 
     ''' <summary>

@@ -250,7 +250,8 @@ Public Class ComboList
             Listbox1.ValueMember = ValueMember
             UpdateDataSource()
 
-            Listbox1.DataSource = value
+            ' UpdateDataSource may have swapped in a copy that holds the "display all" entry.
+            Listbox1.DataSource = _DataSource
             RaiseEvent DataSourceChanged(Me, New EventArgs)
 
         End Set
@@ -634,7 +635,9 @@ Public Class ComboList
         End If
 
         'now set the datasource for listbox
-        If DataSourceType = eDataSourceType.DataTable Then
+        If DataSource Is Nothing Then
+            ' No source yet, as when ShowDisplayAllItem is set first: there is nothing to bind.
+        ElseIf DataSourceType = eDataSourceType.DataTable Then
             If ShowDisplayAllItem Then
                 If displayAllRow Is Nothing Then
                     Dim MyRow = DataTable.NewRow
@@ -643,12 +646,8 @@ Public Class ComboList
                     MyRow(DisplayMember) = " "
                     displayAllRow = MyRow
                 End If
-                For Each item In DataTable.Rows
-                    If Object.ReferenceEquals(item, displayAllRow) Then
-                        DataTable.Rows.InsertAt(displayAllRow, 0)
-                        Exit For
-                    End If
-                Next
+                ' The new row stays detached until it is inserted, so it goes in once.
+                If CType(displayAllRow, DataRow).RowState = DataRowState.Detached Then DataTable.Rows.InsertAt(displayAllRow, 0)
             Else
                 If displayAllRow IsNot Nothing Then
                     For Each item In DataTable.Rows
@@ -720,7 +719,9 @@ Public Class ComboList
             ' list box shows under the current RowFilter.
             For i As Integer = 0 To (DataTable.DefaultView.Count - 1)
                 Dim listValue As Object = GetItemValue(i)
-                If listValue = selectedValue Then
+                ' '=' is not defined for DBNull (the "display all" row holds one), so DBNull
+                ' matches only DBNull.
+                If If(IsDBNull(listValue) OrElse IsDBNull(selectedValue), listValue Is selectedValue, listValue = selectedValue) Then
                     ListBox.SelectedIndex = i
                     Exit For
                 End If
@@ -788,6 +789,8 @@ Public Class ComboList
                         ' FilterText yields LIKE '%'. dv(0) throws when no row matches, and
                         ' Nothing is returned.
                         dv.RowFilter = String.Format("[{0}] LIKE '{1}%'", DisplayMember, EscapeLikeValue(FilterText))
+                        ' DrawItem labels row 0 "display all" only while unfiltered.
+                        IsFiltered = Not String.IsNullOrEmpty(FilterText)
                         FirstFoundItem = New ListItem(dv(0)(DisplayMember), dv(0)(ValueMember))
                     Catch ex As Exception
 
@@ -964,7 +967,7 @@ Public Class ComboList
                     MyItem.Value = drv.Item(ValueMember)
                 Catch ex As Exception
                 End Try
-                If ShowDisplayAllItem AndAlso Object.ReferenceEquals(drv, displayAllRow) Then
+                If ShowDisplayAllItem AndAlso Object.ReferenceEquals(drv.Row, displayAllRow) Then
                     MyItem.Text = DisplayAllText
                 End If
             Case eDataSourceType.List
@@ -985,7 +988,7 @@ Public Class ComboList
                         MyItem.Value = SharedFunctions.GetProperty(item, ValueMember)
                     Catch ex As Exception
                     End Try
-                    If ShowDisplayAllItem AndAlso index = 0 Then MyItem.Text = DisplayAllText
+                    If ShowDisplayAllItem AndAlso index = 0 AndAlso Not IsFiltered Then MyItem.Text = DisplayAllText
                 End If
 
             Case eDataSourceType.Unsupported

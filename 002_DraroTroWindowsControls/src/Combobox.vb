@@ -134,6 +134,8 @@ Public Class ComboBox
         End Get
         Set(ByVal value As Color)
             _BorderColor = value
+            ' The border is painted from the base class's colour.
+            MyBase.BorderColor = value
         End Set
     End Property
     Private _Datasource As Object
@@ -197,6 +199,7 @@ Public Class ComboBox
         End Get
         Set(ByVal value As Color)
             _selectionBorderColor = value
+            MyBase.FocusBorderColor = value
         End Set
     End Property
     <System.Runtime.InteropServices.ComVisible(True)> _
@@ -548,9 +551,9 @@ lIgnore:
         If Me.LimitToList = True Then
             If Me.DataSourceType = eDataSourceType.DataTable Then
                 ' Single quotes are doubled for the filter expression. For example, O'Neil becomes
-                ' DisplayMember = 'O''Neil'. DisplayMember is inserted unquoted as the column
-                ' name.
-                If DataTable.Select(String.Format("{0} = '{1}'", DisplayMember, Replace(Me.Text, "'", "''"))).Count = 0 Then
+                ' [DisplayMember] = 'O''Neil'. The column name is bracketed, so a name with a space
+                ' such as "First Name" works.
+                If DataTable.Select(String.Format("[{0}] = '{1}'", DisplayMember, Replace(Me.Text, "'", "''"))).Count = 0 Then
                     e.ErrorText = ErrorText
                     e.IsError = True
                 End If

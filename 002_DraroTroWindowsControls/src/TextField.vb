@@ -56,6 +56,9 @@ Imports System.Runtime.InteropServices
     Public Shadows Event LostFocus As EventHandler
     Public Shadows Event GotFocus As EventHandler
     Private tempBackColor As Color = Color.White
+    ' Set while Enter writes the editing form. Mono raises Enter before the box has focus, so
+    ' TextChanged would otherwise format the text straight back.
+    Private isEntering As Boolean
     Private WithEvents ParentForm As Form
     <ComVisible(True)> Public Property Locked As Boolean Implements Library.IControl.Locked
     <ComVisible(True)> Public Property TotalAmount As Double
@@ -593,6 +596,7 @@ Imports System.Runtime.InteropServices
                 Exit Sub
             End If
         End If
+        isEntering = True
         Select Case FieldType
             Case eFieldType.Date
                 Try
@@ -602,12 +606,15 @@ Imports System.Runtime.InteropServices
                 End Try
             Case eFieldType.Number, eFieldType.Currency, eFieldType.Percentage
                 Try
-                    ' While editing, numeric fields show the plain Double string of Value, without
-                    ' NumberFormat.
-                    TextBox.Text = Value.ToString
+                    ' While editing, numeric fields show the plain string of Value, without
+                    ' NumberFormat. Percentage shows it in percent, as it is typed: 0.25 as 25.
+                    TextBox.Text = If(FieldType = eFieldType.Percentage, CDec(Value) * 100D, Value).ToString
                 Catch ex As Exception
                 End Try
         End Select
+        isEntering = False
+        ' Writing the text above dropped the selection made first.
+        If SelectAllOnEnter = True Then TextBox.SelectAll()
 
     End Sub
     Private Sub TextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox.TextChanged
@@ -642,7 +649,7 @@ Imports System.Runtime.InteropServices
 
         ' Formatting applies only while the field is unfocused, so text set from code is formatted
         ' and typing is left alone.
-        If Focused = False Then
+        If Focused = False AndAlso Not isEntering Then
             FormatTextField()
         End If
 
@@ -847,7 +854,8 @@ Imports System.Runtime.InteropServices
                     End Try
                 Else
                     Try
-                        TextBox.Text = (GetNumericalValue() * 100D).ToString("P", MyCulture)
+                        ' The "P" format multiplies by 100 itself: 0.25 shows as 25.00 %.
+                        TextBox.Text = GetNumericalValue().ToString("P", MyCulture)
                     Catch ex As Exception
                     End Try
                 End If
@@ -952,7 +960,9 @@ Imports System.Runtime.InteropServices
                     End Try
                 End If
 
-                If IsNumeric(Text) = False Then
+                ' A Percentage field reads its text with or without the sign, as GetNumericalValue
+                ' does, so "25%" passes there.
+                If IsNumeric(If(FieldType = eFieldType.Percentage, Text.Replace("%", ""), Text)) = False Then
                     ValidationResult.Description = "Invalid number"
                     Return ValidationResult
                 End If
