@@ -39,6 +39,8 @@ Public Class MainForm
         Text = "DraroTro controls"
         Size = New Size(860, 600)
         Buttons = eButtons.OKCancel
+        ' The title is drawn on the frame art, which is blank here.
+        FormTitleColor = Color.Black
 
         Dim tabs As New TabControl With {.Dock = DockStyle.Fill}
         Dim controlsPage As New TabPage("Controls") With {.BackColor = Color.White}
