@@ -78,6 +78,7 @@ namespace DraroTro.Library
 
             if (FadeInOut && !DesignMode)
             {
+                // The fade-in runs on a timer, so the form shows and paints while it fades.
                 FormFader fader = GetFader(FadeInDuration);
                 fader.Wait = false;
                 fader.FadeFormIn(false);
