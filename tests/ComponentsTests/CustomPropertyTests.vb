@@ -1,3 +1,6 @@
+' The components share their Office applications, and Mono's late binding is not safe across threads.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class CustomPropertyTests
 
     Private Class Contact
