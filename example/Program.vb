@@ -18,7 +18,7 @@ End Module
 Public Class MainForm
     Inherits DraroTroForm
 
-    Private ReadOnly name As New TextField With {.LabelText = "Name", .Location = New Point(10, 30), .Width = 200}
+    Private ReadOnly name As New TextField With {.LabelText = "Name", .MaxLength = 10, .Location = New Point(10, 30), .Width = 200}
     Private ReadOnly people As New DraroTro.WindowsControls.ComboBox With {.LabelText = "Person", .Location = New Point(10, 75), .Width = 200}
     Private ReadOnly appointment As New DraroTro.WindowsControls.DateTimePicker With {.LabelText = "Appointment", .Location = New Point(10, 120), .Width = 200}
     Private ReadOnly registered As New DraroTro.WindowsControls.CheckBox With {.Text = "Registered", .Location = New Point(10, 150)}

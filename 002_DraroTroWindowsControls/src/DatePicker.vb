@@ -71,10 +71,11 @@ Public Class DatePicker
 #Region "Graphics"
 
     ''' <summary>
-    ''' Shared by every instance, and each constructor sets the same centred alignment on it.
+    ''' Shared by every instance, and each constructor sets the same centred alignment on it. A
+    ''' copy: GenericTypographic itself is shared with the rest of the program.
     ''' </summary>
-    Private Shared textFormat As StringFormat = StringFormat _
-        .GenericTypographic
+    Private Shared textFormat As StringFormat = New StringFormat(StringFormat _
+        .GenericTypographic)
 
 #End Region
 

@@ -627,9 +627,11 @@ Imports System.Runtime.InteropServices
         If MaxLength > 0 Then
             Try
                 ' Substring throws when the text is shorter than MaxLength; the exception is
-                ' caught and the text is kept. With MaxLength 5, "abcdefg" becomes "abcde". A
-                ' MaxLength of 0 means no limit.
+                ' caught and the text is kept. With MaxLength 5, "abcdefg" becomes "abcde": the
+                ' caret goes back to the end, so typing goes on in order. A MaxLength of 0 means
+                ' no limit.
                 TextBox.Text = Text.Substring(0, MaxLength)
+                TextBox.SelectionStart = MaxLength
             Catch ex As Exception
             End Try
         End If

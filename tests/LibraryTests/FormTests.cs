@@ -51,6 +51,26 @@ public class FormTests
     }
 
     [Fact]
+    public void StoppingAnAnimationHandlesNoQueuedWindowMessage()
+    {
+        using (var form = new Form())
+        {
+            form.Show();
+            var animation = new Animation();
+            animation.Animate(new Gauge(), "Level", 100, 5000);
+            PumpUntil(() => animation.IsAnimating());
+            bool handled = false;
+            form.BeginInvoke((Action)(() => handled = true));
+
+            animation.Stop();
+
+            Assert.False(handled);
+            PumpUntil(() => handled);
+            Assert.True(handled);
+        }
+    }
+
+    [Fact]
     public void AFormControllerFadesInHidesItsControlsAndFadesOut()
     {
         using (var form = new FormController { FadeInOut = true, FadeInDuration = 50, FadeOutDuration = 50 })

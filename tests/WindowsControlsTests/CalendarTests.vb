@@ -40,6 +40,14 @@ Public Class CalendarTests
     End Function
 
     <Fact>
+    Public Sub DatePickerLeavesTheProgramsTypographicFormatNearAligned()
+        Using picker As New DatePicker
+            Assert.Equal(StringAlignment.Near, StringFormat.GenericTypographic.Alignment)
+            Assert.Equal(StringAlignment.Near, StringFormat.GenericTypographic.LineAlignment)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DatePickerPicksDatesByKeysArrowsMonthGridAndYearEditor()
         Dim picker As New DatePicker With {.Size = New Size(210, 195)}
         Dim picked As New List(Of Date)

@@ -105,6 +105,10 @@ Public Class TextFieldTests
             field.Case = TextField.eCase.Upper
             field.Text = "abc"
             Assert.Equal("ABC", field.Text)
+            field.Case = TextField.eCase.Normal
+            field.Text = ""
+            EditorInput.Type(field.UnderlyingTextBox, "abcdefghij")
+            Assert.Equal("abcdefgh", field.Text)
         End Using
     End Sub
 

@@ -316,7 +316,6 @@ namespace DraroTro.Library.Animation
             {
                 this.Cancelled = true;
                 this.Animating = false;
-                Application.DoEvents();
             }
         }
 
