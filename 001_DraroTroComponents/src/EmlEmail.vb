@@ -144,10 +144,10 @@ Public Class EmlEmail
         Dim lines As String() = Regex.Split(eml, vbCrLf)
         Dim fields As New List(Of EmlField)
         For Each line As String In lines
-            ' Only lines with exactly one colon are kept. A header whose value holds a colon, such
-            ' as a time, splits into more pieces and is dropped. "Subject: Hi" gives Name
-            ' "Subject" and Value " Hi".
-            Dim fielbits As String() = Regex.Split(line, ":")
+            ' Each line is split at its first colon only, and lines without one are left out.
+            ' "Subject: Hi" gives Name "Subject" and Value " Hi"; a value that holds colons, such
+            ' as a time, is kept whole.
+            Dim fielbits As String() = line.Split(New Char() {":"c}, 2)
             If (fielbits.Length = 2) Then
                 Dim field As New EmlField
                 field.Name = fielbits(0)

@@ -74,8 +74,8 @@ Public Class EmlEmailTests
         Assert.Equal({"Kim kim@example.com Unknown", "Lou lou@example.com Unknown"},
                      email.Recipients.Select(Function(r) String.Format("{0} {1} {2}", r.Name, r.EmailAddress, r.Type)))
         Assert.Equal(" Status", email.EmlFields.Single(Function(f) f.Name = "Subject").Value)
-        ' A line whose value holds a colon is no field.
-        Assert.DoesNotContain(email.EmlFields, Function(f) f.Name = "Date")
+        ' A value that holds colons is kept whole.
+        Assert.Equal(" Mon, 03 Mar 2025 09:15:00 +0000", email.EmlFields.Single(Function(f) f.Name = "Date").Value)
     End Sub
 
 End Class
