@@ -71,8 +71,8 @@ Partial Public Class Document
             Case "justifycenter" : Return Aligned("center")
             Case "justifyright" : Return Aligned("right")
             Case "justifyfull" : Return Aligned("justify")
-            Case "insertunorderedlist" : Return StartElement().Closest("ul") IsNot Nothing
-            Case "insertorderedlist" : Return StartElement().Closest("ol") IsNot Nothing
+            Case "insertunorderedlist" : Return SelectedList("ul") IsNot Nothing
+            Case "insertorderedlist" : Return SelectedList("ol") IsNot Nothing
             Case "fontname"
                 Dim family As String = StartElement().ComputeCurrentStyle().GetPropertyValue("font-family")
                 Return family.Split(","c)(0).Trim(" "c, """"c, "'"c)
@@ -382,10 +382,18 @@ Partial Public Class Document
     End Sub
 
     ''' <summary>
+    ''' The list of the kind that holds the selected text, or the caret where no text is selected.
+    ''' </summary>
+    Private Function SelectedList(ByVal tag As String) As IElement
+        Dim texts As List(Of IText) = VisibleTexts(False)
+        Return If(texts.Count > 0, texts(0).ParentElement, StartElement()).Closest(tag)
+    End Function
+
+    ''' <summary>
     ''' In a list of the kind, its items become paragraphs; else the blocks become its items.
     ''' </summary>
     Private Sub ToggleList(ByVal tag As String)
-        Dim list As IElement = StartElement().Closest(tag)
+        Dim list As IElement = SelectedList(tag)
         If list IsNot Nothing Then
             Record()
             Park()
@@ -448,19 +456,25 @@ Partial Public Class Document
                 Next
             Case DHTMLEDITCMDID.DECMD_DELETEROWS
                 Caret(table.Parent, table.Index())
-                For Each row As IElement In cells.Select(Function(c) c.ParentElement).Distinct()
+                Dim removed As List(Of IElement) = cells.Select(Function(c) c.ParentElement).Distinct().ToList()
+                Dim at As Integer = rows.IndexOf(removed(0)), column As Integer = ColumnOf(first)
+                For Each row As IElement In removed
                     row.Remove()
                 Next
                 If Not table.QuerySelectorAll("tr").Any() Then table.Remove()
+                ' The caret goes to the row below what was removed, else to the one above.
+                CaretInRow(rows.Skip(at).Concat(rows.Take(at).Reverse()).FirstOrDefault(Function(r) r.Parent IsNot Nothing), column)
                 Exit Sub
             Case DHTMLEDITCMDID.DECMD_DELETECOLS
                 Caret(table.Parent, table.Index())
-                For Each column As Integer In cells.Select(Function(c) ColumnOf(c)).Distinct().OrderByDescending(Function(c) c)
+                Dim columns As List(Of Integer) = cells.Select(Function(c) ColumnOf(c)).Distinct().OrderByDescending(Function(c) c).ToList()
+                For Each column As Integer In columns
                     For Each row As IElement In rows
                         If column < row.Children.Length Then row.Children(column).Remove()
                     Next
                 Next
                 If Not table.QuerySelectorAll("td,th").Any() Then table.Remove()
+                CaretInRow(first.ParentElement, columns.Last())
                 Exit Sub
             Case DHTMLEDITCMDID.DECMD_MERGECELLS
                 For Each group As IGrouping(Of IElement, IElement) In cells.GroupBy(Function(c) c.ParentElement)
@@ -478,6 +492,13 @@ Partial Public Class Document
                 Throw New NotSupportedException(cmdID.ToString)
         End Select
         Caret(first, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Puts the caret in the row's cell at the column, or in its last cell, while it has cells.
+    ''' </summary>
+    Private Sub CaretInRow(ByVal row As IElement, ByVal column As Integer)
+        If row IsNot Nothing AndAlso row.Children.Length > 0 Then Caret(row.Children(Math.Min(column, row.Children.Length - 1)), 0)
     End Sub
 
     Private Shared Function ColumnOf(ByVal cell As IElement) As Integer

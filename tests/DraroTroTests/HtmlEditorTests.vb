@@ -84,6 +84,20 @@ Public Class HtmlEditorTests
     End Sub
 
     <Fact>
+    Public Sub BulletsOnThenOffOverTheWholeListLeaveNoList()
+        Dim editor As New HTMLEditor
+        Using Host(editor)
+            Load(editor, "<p>One</p><p>Two</p>")
+            SelectAll(editor)
+            Click(editor, Icon.bulletlist)
+            Assert.Contains("<body><ul><li>One</li><li>Two</li></ul></body>", editor.Html)
+            SelectAll(editor)
+            Click(editor, Icon.bulletlist)
+            Assert.Contains("<body><p>One</p><p>Two</p></body>", editor.Html)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TableInsertedFromTheGridThenARowAdded()
         Dim editor As New HTMLEditor
         Using Host(editor)
@@ -93,6 +107,38 @@ Public Class HtmlEditorTests
             SelectAll(editor)
             Click(editor, Icon.addrowabove)
             Assert.Equal(3, Regex.Matches(editor.Html, "<tr><td></td><td></td><td></td></tr>").Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EscapeClosesTheTablePicker()
+        Dim editor As New HTMLEditor
+        Dim escaped As Boolean
+        Using Host(editor)
+            OnDialog("frmCells", Sub(cells)
+                                     Dim closing As Boolean
+                                     AddHandler cells.FormClosing, Sub() closing = True
+                                     Dim square As Control = cells.Controls(0)
+                                     Dim escape As Message = Message.Create(square.Handle, &H100, New IntPtr(Windows.Forms.Keys.Escape), IntPtr.Zero)
+                                     GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(square, {escape})
+                                     escaped = closing
+                                     If Not escaped Then cells.Close()
+                                 End Sub)
+            Click(editor, Icon.addtable)
+            Assert.True(escaped)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RowThenColumnRemovedFromAThreeByThreeTable()
+        Dim editor As New HTMLEditor
+        Using Host(editor)
+            Load(editor, "<table><tbody><tr><td>a</td><td>b</td></tr><tr><td>c</td><td>d</td></tr><tr><td>e</td><td>f</td></tr></tbody></table>")
+            SelectAll(editor)
+            Click(editor, Icon.addcolumntoleft)
+            Click(editor, Icon.removerow)
+            Click(editor, Icon.removecolumn)
+            Assert.Contains("<tbody><tr><td></td><td>d</td></tr><tr><td></td><td>f</td></tr></tbody>", editor.Html)
         End Using
     End Sub
 
@@ -120,6 +166,24 @@ Public Class HtmlEditorTests
                                        End Sub)
             Click(editor, Icon.image)
             Assert.Contains("Home</a><img src=""" & image & """ width=""40"" height=""20"" alt=""Logo""></body>", editor.Html)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StyleValueEditedInTheStylesDialogReachesTheElement()
+        Dim editor As New HTMLEditor
+        Using Host(editor)
+            Load(editor, "<p>Hi</p>")
+            OnDialog("frmStyles", Sub(dialog)
+                                      Dim grid As Windows.Forms.DataGridView = Find(Of Windows.Forms.DataGridView)(dialog, "dgProps")
+                                      Dim color As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("Style").Value) = "color")
+                                      grid.CurrentCell = color.Cells("Value")
+                                      If grid.EditingControl IsNot Nothing Then grid.EditingControl.Text = "red"
+                                      grid.CurrentCell = grid.Rows(color.Index - 1).Cells("Value")
+                                      dialog.Close()
+                                  End Sub)
+            CType(Find(Of AxDHTMLEdit)(editor).ContextMenuStrip.Items("StyleToolStripMenuItem1"), ToolStripMenuItem).PerformClick()
+            Assert.Contains("<body style=""color: rgba(255, 0, 0, 1)"">", editor.Html)
         End Using
     End Sub
 

@@ -39,6 +39,7 @@ Partial Friend Class frmStyles
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.dgProps.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgProps.HideIDColumn = True
+        Me.dgProps.GridMode = DraroTro.WindowsControls.DataGridView.eGridMode.EditMode
         Me.dgProps.Location = New System.Drawing.Point(0, 0)
         Me.dgProps.Name = "dgProps"
         Me.dgProps.Size = New System.Drawing.Size(397, 537)

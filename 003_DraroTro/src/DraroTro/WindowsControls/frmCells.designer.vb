@@ -31,6 +31,7 @@ Partial Class frmCells
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.ClientSize = New System.Drawing.Size(284, 263)
 		Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
+		Me.KeyPreview = True
 		Me.Name = "frmCells"
 		Me.Opacity = 0.7
 		Me.Text = "frmCells"

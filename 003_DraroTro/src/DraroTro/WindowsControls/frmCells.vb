@@ -121,7 +121,7 @@ Friend Class frmCells
 
 	Private Sub frmCells_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 		If e.KeyCode = Windows.Forms.Keys.Escape Then
-			Me.ParentForm.Close()
+			Me.Close()
 		End If
 	End Sub
 	Private Sub frmCells_Shown(sender As Object, e As EventArgs) Handles Me.Shown
