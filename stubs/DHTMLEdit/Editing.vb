@@ -71,8 +71,8 @@ Partial Public Class Document
             Case "justifycenter" : Return Aligned("center")
             Case "justifyright" : Return Aligned("right")
             Case "justifyfull" : Return Aligned("justify")
-            Case "insertunorderedlist" : Return SelectedList("ul") IsNot Nothing
-            Case "insertorderedlist" : Return SelectedList("ol") IsNot Nothing
+            Case "insertunorderedlist" : Return SelectedHolder("ul") IsNot Nothing
+            Case "insertorderedlist" : Return SelectedHolder("ol") IsNot Nothing
             Case "fontname"
                 Dim family As String = StartElement().ComputeCurrentStyle().GetPropertyValue("font-family")
                 Return family.Split(","c)(0).Trim(" "c, """"c, "'"c)
@@ -88,6 +88,15 @@ Partial Public Class Document
     Friend Function StartElement() As IElement
         If TypeOf Range.Head Is IElement Then Return CType(Range.Head, IElement)
         Return Range.Head.ParentElement
+    End Function
+
+    ''' <summary>
+    ''' The nearest element of the selector that holds the selected text, or the caret where no
+    ''' text is selected.
+    ''' </summary>
+    Private Function SelectedHolder(ByVal selector As String) As IElement
+        Dim texts As List(Of IText) = VisibleTexts(False)
+        Return If(texts.Count > 0, texts(0).ParentElement, StartElement()).Closest(selector)
     End Function
 
     ''' <summary>
@@ -355,9 +364,7 @@ Partial Public Class Document
     End Sub
 
     Private Function Aligned(ByVal value As String) As Boolean
-        Dim texts As List(Of IText) = VisibleTexts(False)
-        Dim start As IElement = If(texts.Count > 0, texts(0).ParentElement, StartElement())
-        Dim block As IElement = start.Closest(String.Join(",", Blocks))
+        Dim block As IElement = SelectedHolder(String.Join(",", Blocks))
         Dim align As String = If(block Is Nothing, Nothing, block.GetAttribute("align"))
         Return align = value OrElse (align Is Nothing AndAlso value = "left")
     End Function
@@ -382,18 +389,10 @@ Partial Public Class Document
     End Sub
 
     ''' <summary>
-    ''' The list of the kind that holds the selected text, or the caret where no text is selected.
-    ''' </summary>
-    Private Function SelectedList(ByVal tag As String) As IElement
-        Dim texts As List(Of IText) = VisibleTexts(False)
-        Return If(texts.Count > 0, texts(0).ParentElement, StartElement()).Closest(tag)
-    End Function
-
-    ''' <summary>
     ''' In a list of the kind, its items become paragraphs; else the blocks become its items.
     ''' </summary>
     Private Sub ToggleList(ByVal tag As String)
-        Dim list As IElement = SelectedList(tag)
+        Dim list As IElement = SelectedHolder(tag)
         If list IsNot Nothing Then
             Record()
             Park()
