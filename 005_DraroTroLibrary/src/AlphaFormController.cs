@@ -757,8 +757,10 @@ namespace DraroTro.Library
 
 		private int GetControlBoxButtonWidth()
 		{
-			Image img = GetControlBoxImage();
-			return img.Width / GetControlBoxButtonCount();
+			using (Image img = GetControlBoxImage())
+			{
+				return img.Width / GetControlBoxButtonCount();
+			}
 		}
 
 		/// <summary>
@@ -770,15 +772,16 @@ namespace DraroTro.Library
 			if (FormControlBoxButtons == eFormControlBoxButtons.None)
 				return new Rectangle(0, 0, 0, 0);
 
-			Image img = GetControlBoxImage();
+			using (Image img = GetControlBoxImage())
+			{
+				Rectangle rect = new Rectangle();
+				rect.X = Width - CornerRadius - ShadowSize - img.Width;
+				rect.Y = ShadowSize;
+				rect.Width = img.Width;
+				rect.Height = img.Height;
 
-			Rectangle rect = new Rectangle();
-			rect.X = Width - CornerRadius - ShadowSize - img.Width;
-			rect.Y = ShadowSize;
-			rect.Width = img.Width;
-			rect.Height = img.Height;
-
-			return rect;
+				return rect;
+			}
 		}
 
 		private Rectangle GetCloseRectangle()
