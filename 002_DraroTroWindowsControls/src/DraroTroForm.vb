@@ -454,13 +454,17 @@ Imports DraroTro.Library.Animation
     Private Function ButtonTop() As Integer
         ' All window buttons share this top, which centers the CloseOn image vertically in the
         ' title bar.
-        Return (TitleBarRectangle.Height / 2) - (My.Resources.CloseOn.Height / 2)
+        Using closeImage = My.Resources.CloseOn
+            Return (TitleBarRectangle.Height / 2) - (closeImage.Height / 2)
+        End Using
     End Function
 
     Private Function TitleBarRectangle() As Rectangle
         ' All title bar geometry follows the height of the TopEdge image, so replacing that
         ' resource moves the title, the buttons, the body and the padding.
-        Return New Rectangle(0, 0, Me.Width, My.Resources.TopEdge.Height)
+        Using topEdgeImage = My.Resources.TopEdge
+            Return New Rectangle(0, 0, Me.Width, topEdgeImage.Height)
+        End Using
     End Function
 
     Private Function GetBodyRectangle() As Rectangle
@@ -481,17 +485,23 @@ Imports DraroTro.Library.Animation
     Private Function CloseButtonRectangle() As Rectangle
         ' The right inset equals TitleTop + 1, so the close button sits as far from the right
         ' edge as the title sits from the top.
-        Return New Rectangle(Me.Width - My.Resources.CloseOff.Width - TitleTop - 1, ButtonTop, My.Resources.CloseOff.Width, My.Resources.CloseOff.Height)
+        Using closeImage = My.Resources.CloseOff
+            Return New Rectangle(Me.Width - closeImage.Width - TitleTop - 1, ButtonTop, closeImage.Width, closeImage.Height)
+        End Using
     End Function
 
     Private Function MaximizeButtonRectangle() As Rectangle
         ' The button is positioned using the MinOn width but sized from CloseOn, so all window
         ' button images must share the same size.
-        Return New Rectangle(CloseButtonRectangle.Left - My.Resources.MinOn.Width - 3, ButtonTop, My.Resources.CloseOn.Width, My.Resources.CloseOn.Height)
+        Using minImage = My.Resources.MinOn, closeImage = My.Resources.CloseOn
+            Return New Rectangle(CloseButtonRectangle.Left - minImage.Width - 3, ButtonTop, closeImage.Width, closeImage.Height)
+        End Using
     End Function
 
     Private Function MinimizeButtonRectangle() As Rectangle
-        Return New Rectangle(MaximizeButtonRectangle.Left - My.Resources.MinOn.Width - 3, ButtonTop, My.Resources.CloseOn.Width, My.Resources.CloseOn.Height)
+        Using minImage = My.Resources.MinOn, closeImage = My.Resources.CloseOn
+            Return New Rectangle(MaximizeButtonRectangle.Left - minImage.Width - 3, ButtonTop, closeImage.Width, closeImage.Height)
+        End Using
     End Function
 
     Private Function OuterBorderRectangle() As Rectangle

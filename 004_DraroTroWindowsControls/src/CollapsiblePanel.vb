@@ -607,7 +607,9 @@ Public Class CollapsiblePanel
         End If
     End Function
     Private Function GetArrowTop() As Integer
-        Return (GetTopRectangle.Height - My.Resources.LeftArrowOff.Height) / 2
+        Using arrowImage = My.Resources.LeftArrowOff
+            Return (GetTopRectangle.Height - arrowImage.Height) / 2
+        End Using
     End Function
     Protected Overridable Function GetTitleWidth() As Integer
         Return GetTextSize.Width
@@ -615,11 +617,13 @@ Public Class CollapsiblePanel
     Protected Function GetArrowRectangle() As Rectangle
         ' Right anchoring puts the button 6 pixels from the left edge. Every other anchor puts it
         ' 6 pixels from the right edge, so a width of 200 with a 16-pixel arrow gives X = 178.
-        If Anchor = eAnchor.Right Then
-            Return New Rectangle(6, GetArrowTop, My.Resources.LeftArrowOff.Width, My.Resources.LeftArrowOff.Height)
-        Else
-            Return New Rectangle(Width - My.Resources.LeftArrowOff.Width - 6, GetArrowTop, My.Resources.LeftArrowOff.Width, My.Resources.LeftArrowOff.Height)
-        End If
+        Using arrowImage = My.Resources.LeftArrowOff
+            If Anchor = eAnchor.Right Then
+                Return New Rectangle(6, GetArrowTop, arrowImage.Width, arrowImage.Height)
+            Else
+                Return New Rectangle(Width - arrowImage.Width - 6, GetArrowTop, arrowImage.Width, arrowImage.Height)
+            End If
+        End Using
     End Function
     Private Function GetCollapsedSize(Optional Adjustment As Integer = 0) As Size
         Select Case Orientation
