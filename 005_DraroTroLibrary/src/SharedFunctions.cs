@@ -576,9 +576,9 @@ namespace DraroTro.Library
         }
 
         /// <summary>
-        /// Day number is zero based and starts on Sunday
+        /// Day number is zero based and starts on Monday
         /// </summary>
-        [Description("Day number is zero based and starts on Sunday")]
+        [Description("Day number is zero based and starts on Monday")]
         [ComVisible(true)]
         public static string GetWeekDay(int dayNumber)
         {
