@@ -926,7 +926,7 @@ Imports DraroTro.Library.Animation
         Me.Resizable = True
         Me.HideControlsWhenResizing = True
         Me.MakeTransparentOnResize = True
-        Me.FormControlBoxButtons = 0
+        Me.FormControlBoxButtons = eFormControlBoxButtons.None
         Me.FadeInDuration = 150
         Me.FadeOutDuration = 150
         Me.FadeInOut = True
