@@ -100,7 +100,7 @@ namespace DraroTro.Library
             if (strEmail.Trim() == "")
                 return false;
 
-            string[] arrName = strEmail.Split((char)'@');
+            string[] arrName = strEmail.Split('@');
             if (arrName.GetUpperBound(0) != 1)
                 return false;
 
@@ -111,7 +111,7 @@ namespace DraroTro.Library
 
                 for (int i = 1; i <= s.Length; i++)
                 {
-                    string letter = s.Substring((int)(i - 1), (int)1).ToLower();
+                    string letter = s.Substring(i - 1, 1).ToLower();
                     if ("abcdefghijklmnopqrstuvwxyz_-.".IndexOf(letter, 0) + 1 <= 0 && !IsNumeric(letter))
                         return false;
                 }
@@ -120,14 +120,14 @@ namespace DraroTro.Library
                     return false;
             }
 
-            if (arrName[1].IndexOf((string)".", 0) + 1 <= 0)
+            if (arrName[1].IndexOf(".", 0) + 1 <= 0)
                 return false;
 
-            int i2 = arrName[1].Length - (arrName[1].LastIndexOf((string)".") + 1);
-            if ((i2 != 2) && (i2 != 3) && (i2 != 4))
+            int topLevelDomainLength = arrName[1].Length - (arrName[1].LastIndexOf(".") + 1);
+            if ((topLevelDomainLength != 2) && (topLevelDomainLength != 3) && (topLevelDomainLength != 4))
                 return false;
 
-            if ((strEmail.IndexOf((string)"..", 0) + 1) > 0)
+            if ((strEmail.IndexOf("..", 0) + 1) > 0)
                 return false;
 
             return true;
@@ -262,8 +262,7 @@ namespace DraroTro.Library
             // Create a new blank instance of the type...
             T item = Activator.CreateInstance<T>();
 
-            PropertyInfo[] properties = item.GetType().GetProperties();
-            return properties;
+            return item.GetType().GetProperties();
         }
 
         ///<summary>
@@ -276,7 +275,7 @@ namespace DraroTro.Library
         }
 
         ///<summary>
-        /// Returns a collection of properties and values from a specific item.
+        /// Returns a collection of property names and types from a specific item.
         ///</summary>
         [ComVisible(true)]
         public static List<ColumnInfo> GetColumnInfos(object item)
@@ -286,7 +285,7 @@ namespace DraroTro.Library
             // Iterate through every property within the object...
             PropertyInfo[] properties = item.GetProperties();
             foreach (PropertyInfo subItem in properties)
-                // Store the name and value...
+                // Store the name and type...
                 columns.Add(new ColumnInfo(subItem.Name, subItem.GetPropertyType()));
 
             return columns;
@@ -765,7 +764,7 @@ namespace DraroTro.Library
                 return Convert.ToInt32(value);
 
             double factor = Math.Pow(10, decimalPlaces);
-            double val = Convert.ToDouble((value * factor) + .5);
+            double val = (value * factor) + .5;
 
             return Convert.ToInt32(val / factor);
         }
@@ -844,8 +843,7 @@ namespace DraroTro.Library
         public static bool IsConnectedToInternet()
         {
             int flags;
-            bool connected = WinAPI.InternetGetConnectedState(out flags, 0);
-            return connected;
+            return WinAPI.InternetGetConnectedState(out flags, 0);
         }
 
         [ComVisible(true)]
@@ -881,19 +879,19 @@ namespace DraroTro.Library
         [ComVisible(true)]
         public static List<string> GetAllFiles(string folderPath, bool iterateSubFolders)
         {
-            List<string> returnFolders = new List<string>();
+            List<string> files = new List<string>();
 
             if (iterateSubFolders)
             {
                 List<string> subFolders = GetAllFolders(folderPath);
 
                 foreach (string folder in subFolders)
-                    returnFolders.AddRange(FileIterator.GetAllFiles(folder));
+                    files.AddRange(FileIterator.GetAllFiles(folder));
             }
             else
-                returnFolders.AddRange(FileIterator.GetAllFiles(folderPath));
+                files.AddRange(FileIterator.GetAllFiles(folderPath));
 
-            return returnFolders;
+            return files;
         }
 
         ///<summary>
