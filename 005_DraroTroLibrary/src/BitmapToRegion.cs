@@ -22,7 +22,7 @@ namespace DraroTro.Library
             //Save some time by creating the path at the size we need then adding our key pixel rectangles
             GraphicsPath createRegionPath = new GraphicsPath();
 
-            //Loop through the bitmap making 1 by 1 rectangles of the key color and adding them to the path
+            //Loop through the bitmap making 1 by 1 rectangles of every pixel that is not the key color and adding them to the path
             for (int x = 0; x < inputBmp.Width; x++)
             {
                 for (int y = 0; y < inputBmp.Height; y++)
@@ -91,8 +91,7 @@ namespace DraroTro.Library
 
             System.Drawing.Imaging.BitmapData bmpData = bitmap.LockBits(boundsRect, System.Drawing.Imaging.ImageLockMode.ReadOnly, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
 
-            IntPtr bas1 = bmpData.Scan0;
-            uint* pixelPtr = (uint*)bas1.ToPointer();
+            uint* pixelPtr = (uint*)bmpData.Scan0.ToPointer();
 
             GraphicsPath path = new GraphicsPath();
 

@@ -1338,9 +1338,9 @@ namespace DraroTro.Library
         {
             IList newList = (IList)Activator.CreateInstance(list.GetType());
 
-            ArrayList sortedList = new ArrayList(list);
+            ArrayList items = new ArrayList(list);
 
-            foreach (object item in sortedList)
+            foreach (object item in items)
             {
                 newList.Add(item);
             }
@@ -1357,9 +1357,7 @@ namespace DraroTro.Library
         {
             if (e.Data.GetData("FileName") is Array files && files.Length == 1 && files.GetValue(0) is string)
             {
-                string file = ((string[])files)[0];
-
-                return file;
+                return ((string[])files)[0];
             }
 
             return "";
@@ -1377,9 +1375,7 @@ namespace DraroTro.Library
 
             if (!string.IsNullOrEmpty(fileName))
             {
-                FileInfo file = new FileInfo(fileName);
-
-                return file;
+                return new FileInfo(fileName);
             }
 
             return null;
@@ -1391,17 +1387,17 @@ namespace DraroTro.Library
             var data = new OutlookDataObject(e.Data); 
             
             //the names of the dragged files
-            var stream = (string[])data.GetData("FileGroupDescriptor");
+            var fileNames = (string[])data.GetData("FileGroupDescriptor");
 
             //the contents of the dragged files
             var filecontents = (System.IO.MemoryStream[])data.GetData("FileContents");
 
-            var filename = Path.GetFileName(stream[0]);
-            var comstream = filecontents[0];
+            var filename = Path.GetFileName(fileNames[0]);
+            var contents = filecontents[0];
 
             //write the first dragged file to disk
             var fs = System.IO.File.Create(filename);
-            comstream.WriteTo(fs);
+            contents.WriteTo(fs);
             fs.Close();
 
             return filename;

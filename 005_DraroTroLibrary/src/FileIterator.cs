@@ -16,9 +16,7 @@ namespace DraroTro.Library
             files = new List<string>();
 
             DirectoryInfo parent = new DirectoryInfo(parentFolder);
-            FileInfo[] files2 = parent.GetFiles();
-
-            foreach (FileInfo file in files2)
+            foreach (FileInfo file in parent.GetFiles())
             {
                 files.Add(file.FullName);
             }

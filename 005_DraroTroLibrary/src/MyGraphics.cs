@@ -110,8 +110,7 @@ namespace DraroTro.Library
             switch (strecthMode)
             {
                 case eStretchMode.None:
-                    var destRect = new Rectangle(0, 0, image.Width, image.Height);
-                    graphics.DrawImage(image, rectangle, destRect, GraphicsUnit.Pixel);
+                    graphics.DrawImage(image, rectangle, new Rectangle(0, 0, image.Width, image.Height), GraphicsUnit.Pixel);
                     break;
                 case eStretchMode.MiddleClippedToFit:
                 case eStretchMode.Stretch:
@@ -122,12 +121,10 @@ namespace DraroTro.Library
                     break;
                 case eStretchMode.SliceYToFit:
                     rectangle.Width = rectangle.Width * 3;
-                    var destRect3 = new Rectangle(0, 0, image.Width, image.Height);
-                    graphics.DrawImage(image, rectangle, destRect3, GraphicsUnit.Pixel);
+                    graphics.DrawImage(image, rectangle, new Rectangle(0, 0, image.Width, image.Height), GraphicsUnit.Pixel);
                     break;
                 case eStretchMode.StretchImageToFit:
-                    var destRect4 = new Rectangle(0, 0, image.Width - 1, image.Height);
-                    graphics.DrawImage(image, rectangle, destRect4, GraphicsUnit.Pixel);
+                    graphics.DrawImage(image, rectangle, new Rectangle(0, 0, image.Width - 1, image.Height), GraphicsUnit.Pixel);
                     break;
             }
         }
@@ -347,7 +344,7 @@ namespace DraroTro.Library
             foreach (var name in knowNames)
             {
                 KnownColor knowColor = (KnownColor)Enum.Parse(typeof(KnownColor), name);
-                if ((int)(knowColor) > 27) colors.Add(knowColor);
+                if (knowColor > KnownColor.Transparent) colors.Add(knowColor);
             }
             return colors;
         }
