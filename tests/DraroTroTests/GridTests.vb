@@ -2,7 +2,7 @@ Imports DraroTro.WindowsControls
 Imports Grid = DraroTro.WindowsControls.DataGridView
 
 ''' <summary>
-''' The DataGridView (A3) as a form hosts it: bound with SetDataSource, sorted, grouped, edited.
+''' The DataGridView as a form hosts it: bound with SetDataSource, sorted, grouped, edited.
 ''' </summary>
 Public Class GridTests
 

@@ -1,7 +1,7 @@
 Imports DraroTro.WindowsControls
 
 ''' <summary>
-''' The LanguageDialog (A4): shown modally, a language picked and confirmed.
+''' The LanguageDialog: shown modally, a language picked and confirmed.
 ''' </summary>
 Public Class LanguageDialogTests
 

@@ -1,7 +1,7 @@
 Imports DraroTro.WindowsControls
 
 ''' <summary>
-''' The List (A2) as a form hosts it: bound or filled by AddItem, checked, filtered, sorted.
+''' The List as a form hosts it: bound or filled by AddItem, checked, filtered, sorted.
 ''' </summary>
 Public Class ListTests
 

@@ -3,7 +3,7 @@ using System.IO;
 using DraroTro.Library;
 using Xunit;
 
-// L9 log, registry settings and application information.
+// Log, registry settings and application information.
 public class ApplicationTests
 {
     [Fact]

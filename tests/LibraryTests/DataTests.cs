@@ -14,7 +14,7 @@ public class Person
     public string Greet(string name) { return "Hello " + name; }
 }
 
-// L1 reflection and data mapping, L2 SQL text helpers, L10 progress items.
+// Reflection and data mapping, SQL text helpers, progress items.
 public class DataTests
 {
     [Fact]

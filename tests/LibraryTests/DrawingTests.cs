@@ -7,7 +7,7 @@ using System.Windows.Forms;
 using DraroTro.Library;
 using Xunit;
 
-// L5 drawing and images.
+// Drawing and images.
 public class DrawingTests
 {
     private static Bitmap Filled(int width, int height, Color color)

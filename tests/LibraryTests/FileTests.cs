@@ -6,7 +6,7 @@ using System.Windows.Forms;
 using DraroTro.Library;
 using Xunit;
 
-// L4 files and dragged Outlook items.
+// Files and dragged Outlook items.
 public class FileTests : IDisposable
 {
     private readonly string root = Path.Combine(Path.GetTempPath(), "lib-files-" + Guid.NewGuid().ToString("N"));

@@ -12,7 +12,7 @@ public class Gauge
     public double Level { get; set; }
 }
 
-// L6 animation and L7 borderless forms.
+// Animation and borderless forms.
 public class FormTests
 {
     private static void PumpUntil(Func<bool> done)

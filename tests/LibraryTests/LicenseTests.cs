@@ -6,7 +6,7 @@ using System.Windows.Forms;
 using DraroTro.Library;
 using Xunit;
 
-// L8 licensing.
+// Licensing.
 public class LicenseTests
 {
     private const string Product = "Library Tests Product";

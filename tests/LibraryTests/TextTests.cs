@@ -2,7 +2,7 @@ using System;
 using DraroTro.Library;
 using Xunit;
 
-// L3 string, validation and date helpers.
+// String, validation and date helpers.
 public class TextTests
 {
     [Fact]

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' W6 DatePicker and DateTimePicker, W9 calendar model.
+''' DatePicker and DateTimePicker, calendar model.
 ''' </summary>
 Public Class CalendarTests
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' W2 MessageBox, MessageForm and InputBox dialogs; My.Functions MessageBox and InputBox.
+''' MessageBox, MessageForm and InputBox dialogs; My.Functions MessageBox and InputBox.
 ''' </summary>
 Public Class DialogTests
 

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' W1 DraroTroForm.
+''' DraroTroForm.
 ''' </summary>
 Public Class FormTests
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' W10 My.Functions: sample data, app folder, image slices.
+''' My.Functions: sample data, app folder, image slices.
 ''' </summary>
 Public Class FunctionsTests
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' W7 Layout: LayoutItem, FlowLayoutPanel, Panel (FormFooter: see FormTests).
+''' Layout: LayoutItem, FlowLayoutPanel, Panel (FormFooter: see FormTests).
 ''' </summary>
 Public Class LayoutTests
 

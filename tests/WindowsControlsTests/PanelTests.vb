@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' W8 CollapsiblePanel.
+''' CollapsiblePanel.
 ''' </summary>
 Public Class PanelTests
 
