@@ -43,7 +43,7 @@ Public Class ColumnPickerForm : Inherits System.Windows.Forms.Form
 		MyBase.FormBorderStyle = Windows.Forms.FormBorderStyle.None
 		Me.SetFormRegion()
 
-		FormFader = New FormFader(CType(Me, Form), 1)
+		FormFader = New FormFader(Me, 1)
 
 		Me.AddColumns()
 

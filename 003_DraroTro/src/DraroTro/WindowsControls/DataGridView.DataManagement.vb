@@ -296,11 +296,10 @@ Namespace DraroTro.WindowsControls
                 Else
                     sourceList = value
                 End If
-                Dim typ As New Object
                 ' An instance of the element type is created to read its columns, so that type
                 ' needs a public parameterless constructor.
-                typ = Activator.CreateInstance(sourceList.AsQueryable.ElementType)
-                colInfos = Library.GetColumnInfos(typ)
+                Dim sampleItem As Object = Activator.CreateInstance(sourceList.AsQueryable.ElementType)
+                colInfos = Library.GetColumnInfos(sampleItem)
                 rowCount = value.Count
                 _DataSourceType = Library.eDataSourceType.List
             Else

@@ -412,8 +412,7 @@ Namespace DraroTro.WindowsControls
                                             Else
                                                 newValue = ""
                                             End If
-                                            Dim txt As String = newValue.ToString
-                                            newValue = txt.Split(New [Char]() {vbLf})(0)
+                                            newValue = newValue.Split(New [Char]() {vbLf})(0)
                                             'removing extra returns
                                         End If
 
@@ -559,10 +558,10 @@ Namespace DraroTro.WindowsControls
                     Dim groupName As String = row.Tag.ToString
                     Dim cell As DataGridViewCell = row.Cells(GetFirstVisibleCellIndex)
                     Dim cellRect As Rectangle = GetCellDisplayRectangle(GetFirstVisibleCellIndex, e.RowIndex, False)
-                    Dim checkboxImage As Image = My.Resources.expandedNode
+                    Dim glyphImage As Image = My.Resources.expandedNode
                     ' Mirrors the glyph placement in CellPainting: 4 px in from the left and
                     ' centred in the top RowTemplate.Height.
-                    Dim grRect As New Rectangle(cellRect.X + 4, (RowTemplate.Height - checkboxImage.Height) / 2, checkboxImage.Width, checkboxImage.Height)
+                    Dim grRect As New Rectangle(cellRect.X + 4, (RowTemplate.Height - glyphImage.Height) / 2, glyphImage.Width, glyphImage.Height)
                     If grRect.Contains(e.Location) Then
                         If IsGroupCollapsed(groupName) Then
                             ExpandGroup(groupName)
@@ -1261,8 +1260,7 @@ Namespace DraroTro.WindowsControls
         Private Function GetHighLightRectangle(ByVal rectangle As Rectangle) As Rectangle
             ' The gradient runs over a rectangle inset 2 px on each side. A row 200 wide at X 1
             ' gives X 3, width 196.
-            Dim outerRect As New Rectangle(rectangle.X + 2, rectangle.Y, rectangle.Width - 4, rectangle.Height)
-            Return outerRect
+            Return New Rectangle(rectangle.X + 2, rectangle.Y, rectangle.Width - 4, rectangle.Height)
         End Function
         Private Function GetHighlightPath(ByVal rectangle As Rectangle) As Drawing2D.GraphicsPath
             Return Library.GetRoundedRectangle(rectangle, 2)

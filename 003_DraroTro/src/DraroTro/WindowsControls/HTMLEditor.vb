@@ -286,7 +286,7 @@ Public Class HTMLEditor
     ''' The image menu item uses MSHTML's own InsertImage dialog (showUI True), unlike the toolbar
     ''' image button, which opens frmInsertImage.
     ''' </summary>
-    Private Sub StyleToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddImageToolStripMenuItem.Click
+    Private Sub AddImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddImageToolStripMenuItem.Click
 
         Try
             HtmlDocument.execCommand("InsertImage", True, "")
@@ -629,7 +629,7 @@ Public Class HTMLEditor
     ''' The timer is stopped after the refresh, so each restart from SelectionChanged yields exactly
     ''' one refresh.
     ''' </summary>
-    Private Sub T_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _timer.Tick
+    Private Sub _timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _timer.Tick
         SelectionChangedSub()
         _timer.Enabled = False
     End Sub
@@ -1013,7 +1013,7 @@ L0:
 
         Try
 
-            Dim fileExt As String = Path.GetExtension(fileName).ToString.ToLower()
+            Dim fileExt As String = Path.GetExtension(fileName).ToLower()
 
             If fileExt = ".htm" OrElse fileExt = ".html" Then
 

@@ -18,7 +18,7 @@ Public Class HtmlToolStrip
 		''' </summary>
 		Public Property Parent As HtmlToolStrip
 
-		Dim cToolbar As New HtmlToolImages
+		Dim toolImages As New HtmlToolImages
 		Dim ToolImage As Bitmap
 		
 		Public Property ToolbarImage() As HtmlToolImages.eIconName
@@ -28,7 +28,7 @@ Public Class HtmlToolStrip
 			Set(ByVal value As HtmlToolImages.eIconName)
 				_ToolbarImage = value
 				Try
-					ToolImage = cToolbar.GetIcon(value)
+					ToolImage = toolImages.GetIcon(value)
 					Image = ToolImage
 				Catch
 					Image = Nothing

@@ -1305,8 +1305,8 @@ Public Class List
         Return listWidth
     End Function
 
-    Function CalculateHeightFromItems(ByVal Items As Integer) As Object
-        Return Items * ItemHeight
+    Function CalculateHeightFromItems(ByVal itemCount As Integer) As Object
+        Return itemCount * ItemHeight
     End Function
 
     ''' <summary>
@@ -1347,7 +1347,7 @@ Public Class List
 #Region " CheckedList "
     Private Function GetItemCheckRectangle(ByVal Index As Integer) As Rectangle
         Dim Y As Integer = (Index * ItemHeight) + ((ItemHeight - CheckBoxSize.Height) / 2) + GetItemVerticalPadding()
-        Return New Rectangle(4, Y, CheckBoxSize.Width, CheckBoxSize.Height)
+        Return New Rectangle(ItemPadding, Y, CheckBoxSize.Width, CheckBoxSize.Height)
     End Function
 #End Region
 
@@ -1359,7 +1359,7 @@ Public Class List
         If Type = eListType.CheckedImageList Then
             Return New Rectangle(8 + CheckBoxSize.Width, Y, ImageSize.Width, ImageSize.Height)
         ElseIf Type = eListType.ImageList Then
-            Return New Rectangle(4, Y, ImageSize.Width, ImageSize.Height)
+            Return New Rectangle(ItemPadding, Y, ImageSize.Width, ImageSize.Height)
         End If
     End Function
 #End Region
@@ -1418,7 +1418,7 @@ Public Class List
             Case eListType.ImageList
                 X = 6 + ImageSize.Width
             Case Else
-                X = 4
+                X = ItemPadding
         End Select
 
         Return New Rectangle(X, Y - 1, Me.Width - X, ItemHeight)

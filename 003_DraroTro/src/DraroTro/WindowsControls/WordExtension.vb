@@ -32,8 +32,7 @@ Namespace DraroTro.WindowsControls
 
         Public Function BrowseForDocument() As String
             Try
-                Dim fileName As String = SharedFunctions.BrowseForFile("Word Documents", "Word Document|*.doc")
-                Return fileName
+                Return SharedFunctions.BrowseForFile("Word Documents", "Word Document|*.doc")
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Information)
                 Return ""

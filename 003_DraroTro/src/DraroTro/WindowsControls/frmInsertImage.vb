@@ -50,7 +50,7 @@ Public Class frmInsertImage
         End If
     End Sub
 
-    Private Sub btnCanCel_Click(ByVal sender As System.Object, _
+    Private Sub BtnClose_Click(ByVal sender As System.Object, _
                                 ByVal e As System.EventArgs) Handles BtnClose.Click
         Close()
     End Sub

@@ -33,20 +33,20 @@ Public Class frmInsertLink : Inherits DraroTroForm
 
     Private Sub btnInsert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInsert.Click
 
-        Dim IHTMLAnchorElement As mshtml.IHTMLAnchorElement
-        IHTMLAnchorElement = Me.HTMLEditor.HtmlDocument.createElement("a")
-        IHTMLAnchorElement.href = Me.txtURL.Text
+        Dim anchor As mshtml.IHTMLAnchorElement
+        anchor = Me.HTMLEditor.HtmlDocument.createElement("a")
+        anchor.href = Me.txtURL.Text
 
-        Dim IHTMLElement As mshtml.IHTMLElement
-        IHTMLElement = IHTMLAnchorElement
+        Dim anchorElement As mshtml.IHTMLElement
+        anchorElement = anchor
 
         Select Case Me.HTMLEditor.GetSelectionType
             Case HTMLEditor.SelectionType.Text
                 ' For a text selection the selected text becomes the link body, while for a
                 ' control selection its outerHTML keeps the whole element inside the anchor.
-                IHTMLElement.innerHTML = Me.HTMLEditor.GetSelectedText
+                anchorElement.innerHTML = Me.HTMLEditor.GetSelectedText
             Case HTMLEditor.SelectionType.Control
-                IHTMLElement.innerHTML = Me.HTMLEditor.GetSelectedElement.outerHTML
+                anchorElement.innerHTML = Me.HTMLEditor.GetSelectedElement.outerHTML
             ' With neither kind of selection nothing is inserted and the dialog stays open.
             Case Else
                 Exit Sub
@@ -54,7 +54,7 @@ Public Class frmInsertLink : Inherits DraroTroForm
 
         ' The anchor is never attached to the document itself. Only its markup is inserted at the
         ' selection.
-        HTMLEditor.InsertHtml(IHTMLElement.outerHTML)
+        HTMLEditor.InsertHtml(anchorElement.outerHTML)
 
         Me.Close()
 

@@ -53,8 +53,8 @@ Friend Class frmTableProps
         Try
             Table.cellSpacing = CellSpacing.Text
             Table.cellPadding = CellPadding.Text
-            Table.width = CType(Me.Width.Text, String)
-            Table.height = CType(Me.Height.Text, String)
+            Table.width = Me.Width.Text
+            Table.height = Me.Height.Text
             Table.border = Border.Text
 
             HTML.Table = Table
