@@ -3,7 +3,7 @@ Imports System.Reflection
 ''' <summary>
 ''' Sends mouse and key input through a control's own protected handlers, as Windows Forms does.
 ''' </summary>
-Public NotInheritable Class EditorInput
+Public NotInheritable Class ControlInput
 
     Public Shared Sub Raise(control As Control, handler As String, Optional e As EventArgs = Nothing)
         Dim method = GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -11,18 +11,18 @@ Public NotInheritable Class EditorInput
     End Sub
 
     Public Shared Sub Mouse(control As Control, handler As String, x As Integer, y As Integer)
-        EditorInput.Raise(control, handler, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+        ControlInput.Raise(control, handler, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
     End Sub
 
     Public Shared Sub Key(control As Control, keyData As Windows.Forms.Keys)
-        EditorInput.Raise(control, "OnKeyDown", New KeyEventArgs(keyData))
+        ControlInput.Raise(control, "OnKeyDown", New KeyEventArgs(keyData))
     End Sub
 
     ''' <summary>Types characters into a text box: each one is inserted unless KeyPress handles it.</summary>
     Public Shared Sub Type(box As TextBox, characters As String)
         For Each character In characters
             Dim e As New KeyPressEventArgs(character)
-            EditorInput.Raise(box, "OnKeyPress", e)
+            ControlInput.Raise(box, "OnKeyPress", e)
             If Not e.Handled Then box.SelectedText = character
         Next
     End Sub
@@ -37,20 +37,20 @@ Public Class ButtonTests
         Dim actions As New List(Of Integer)
         AddHandler button.Click, Sub(sender, e) actions.Add(e.Action)
         Using form = Host(button)
-            EditorInput.Raise(button, "OnMouseMove")
+            ControlInput.Raise(button, "OnMouseMove")
             Assert.Equal(BaseButton.eButtonState.Hover, button.ButtonState)
             Pump(Function() button.HoverOpacity = 255)
             Assert.Equal(255, button.HoverOpacity)
 
-            EditorInput.Raise(button, "OnMouseLeave", EventArgs.Empty)
+            ControlInput.Raise(button, "OnMouseLeave", EventArgs.Empty)
             Assert.Equal(BaseButton.eButtonState.Normal, button.ButtonState)
             Pump(Function() button.HoverOpacity = 0)
             Assert.Equal(0, button.HoverOpacity)
 
-            EditorInput.Raise(button, "OnMouseDown")
+            ControlInput.Raise(button, "OnMouseDown")
             Assert.Equal(BaseButton.eButtonState.Pressed, button.ButtonState)
-            EditorInput.Raise(button, "OnMouseUp")
-            EditorInput.Raise(button, "OnClick", EventArgs.Empty)
+            ControlInput.Raise(button, "OnMouseUp")
+            ControlInput.Raise(button, "OnClick", EventArgs.Empty)
             Assert.Equal(BaseButton.eButtonState.Hover, button.ButtonState)
             button.PerformClick()
             Assert.Equal({7, 7}, actions)
@@ -62,14 +62,14 @@ Public Class ButtonTests
     Public Sub ToggleButtonStaysPressedUntilPressedAgain()
         Dim button As New DraroTro.WindowsControls.Button("Bold", 1) With {.Toggle = True}
         Using form = Host(button)
-            EditorInput.Raise(button, "OnMouseDown")
-            EditorInput.Raise(button, "OnMouseUp")
-            EditorInput.Raise(button, "OnMouseLeave", EventArgs.Empty)
-            EditorInput.Raise(button, "OnMouseMove")
+            ControlInput.Raise(button, "OnMouseDown")
+            ControlInput.Raise(button, "OnMouseUp")
+            ControlInput.Raise(button, "OnMouseLeave", EventArgs.Empty)
+            ControlInput.Raise(button, "OnMouseMove")
             Assert.Equal(BaseButton.eButtonState.Pressed, button.ButtonState)
 
-            EditorInput.Raise(button, "OnMouseDown")
-            EditorInput.Raise(button, "OnMouseUp")
+            ControlInput.Raise(button, "OnMouseDown")
+            ControlInput.Raise(button, "OnMouseUp")
             Assert.Equal(BaseButton.eButtonState.Hover, button.ButtonState)
         End Using
     End Sub
@@ -104,7 +104,7 @@ Public Class ButtonTests
             Assert.Equal(1, changes)
 
             box.Locked = True
-            EditorInput.Raise(box, "OnClick", EventArgs.Empty)
+            ControlInput.Raise(box, "OnClick", EventArgs.Empty)
             box.Checked = False
             Assert.Equal(True, box.Value)
             Assert.Equal(1, changes)
@@ -125,12 +125,12 @@ Public Class ButtonTests
             Dim fullWidth = label.Width
             Assert.Equal(18, label.Height)
 
-            EditorInput.Raise(label, "OnMouseDown")
-            EditorInput.Raise(label, "OnMouseUp")
-            EditorInput.Raise(label, "OnClick", EventArgs.Empty)
+            ControlInput.Raise(label, "OnMouseDown")
+            ControlInput.Raise(label, "OnMouseUp")
+            ControlInput.Raise(label, "OnClick", EventArgs.Empty)
             Assert.True(label.Pressed)
             Assert.Equal(1, clicks)
-            EditorInput.Raise(label, "OnMouseDown")
+            ControlInput.Raise(label, "OnMouseDown")
             Assert.False(label.Pressed)
 
             label.Value = Nothing

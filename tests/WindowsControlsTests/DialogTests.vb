@@ -87,7 +87,7 @@ Public Class DialogTests
 
             WhenDialogShows(Sub(dialog)
                                 Descendants(Of TextField)(dialog).Single().Text = "Bob"
-                                EditorInput.Key(dialog, Windows.Forms.Keys.Escape)
+                                ControlInput.Key(dialog, Windows.Forms.Keys.Escape)
                             End Sub)
             Dim cancelled = Assert.Throws(Of Exception)(Function() DraroTro.WindowsControls.My.Functions.InputBox("Your name?", "Name"))
             Assert.Equal("User cancelled", cancelled.Message)
@@ -98,15 +98,15 @@ Public Class DialogTests
     Public Sub EnterClicksOKAndEscapeClosesWithoutAResult()
         Dim ok As New DraroTro.WindowsControls.MessageBox("Saved", "Files", MessageForm.eMessageBoxType.Information, MessageForm.MessageButtons.OKCancel) With {.FadeInOut = False}
         ok.Show()
-        EditorInput.Key(ok, Windows.Forms.Keys.Enter)
+        ControlInput.Key(ok, Windows.Forms.Keys.Enter)
         Assert.Equal(MessageForm.MessageResult.OK, ok.Result)
         Assert.False(ok.Visible)
 
         Dim question As New DraroTro.WindowsControls.MessageBox("Delete?", "Files", MessageForm.eMessageBoxType.Question, MessageForm.MessageButtons.YesNo) With {.FadeInOut = False}
         question.Show()
-        EditorInput.Key(question, Windows.Forms.Keys.Enter)
+        ControlInput.Key(question, Windows.Forms.Keys.Enter)
         Assert.True(question.Visible)
-        EditorInput.Key(question, Windows.Forms.Keys.Escape)
+        ControlInput.Key(question, Windows.Forms.Keys.Escape)
         Assert.False(question.Visible)
         Assert.Equal(-1, CInt(question.Result))
     End Sub
@@ -118,7 +118,7 @@ Public Class DialogTests
             box.Show()
             Pump()
             Assert.Equal({"Yes", "No"}, FooterButtons(box).Select(Function(b) b.Text))
-            EditorInput.Key(box, Windows.Forms.Keys.Enter)
+            ControlInput.Key(box, Windows.Forms.Keys.Enter)
             Assert.True(box.Visible)
         End Using
     End Sub

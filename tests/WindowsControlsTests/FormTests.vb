@@ -66,14 +66,14 @@ Public Class FormTests
                 AddHandler f.OnNo, Sub(s, e) events.Add("No")
                 AddHandler f.OnCancel, Sub(s, e) events.Add("Cancel")
             Next
-            EditorInput.Key(form, Windows.Forms.Keys.Enter)
-            EditorInput.Key(form, Windows.Forms.Keys.Escape)
-            EditorInput.Key(save, Windows.Forms.Keys.S)
-            EditorInput.Key(save, Windows.Forms.Keys.S Or Windows.Forms.Keys.Control)
-            EditorInput.Key(yesNo, Windows.Forms.Keys.Enter)
-            EditorInput.Key(yesNo, Windows.Forms.Keys.Escape)
-            EditorInput.Key(yesNo, Windows.Forms.Keys.Y)
-            EditorInput.Key(yesNo, Windows.Forms.Keys.N)
+            ControlInput.Key(form, Windows.Forms.Keys.Enter)
+            ControlInput.Key(form, Windows.Forms.Keys.Escape)
+            ControlInput.Key(save, Windows.Forms.Keys.S)
+            ControlInput.Key(save, Windows.Forms.Keys.S Or Windows.Forms.Keys.Control)
+            ControlInput.Key(yesNo, Windows.Forms.Keys.Enter)
+            ControlInput.Key(yesNo, Windows.Forms.Keys.Escape)
+            ControlInput.Key(yesNo, Windows.Forms.Keys.Y)
+            ControlInput.Key(yesNo, Windows.Forms.Keys.N)
             Assert.Equal({"OK", "Cancel", "Save", "Yes", "No"}, events)
         End Using
     End Sub
@@ -86,13 +86,13 @@ Public Class FormTests
                 Assert.Equal(DraroTroForm.eStatus.Busy, form.Status)
                 Assert.Equal("Saving", form.StatusText)
                 Assert.Equal(Cursors.AppStarting, form.Cursor)
-                EditorInput.Mouse(form, "OnMouseDown", closeBox.X + 2, closeBox.Y + 2)
+                ControlInput.Mouse(form, "OnMouseDown", closeBox.X + 2, closeBox.Y + 2)
                 Assert.True(form.Visible)
             End Using
             Assert.Equal(DraroTroForm.eStatus.Ready, form.Status)
             Assert.Equal("", form.StatusText)
             Assert.Equal(Cursors.Default, form.Cursor)
-            EditorInput.Mouse(form, "OnMouseDown", closeBox.X + 2, closeBox.Y + 2)
+            ControlInput.Mouse(form, "OnMouseDown", closeBox.X + 2, closeBox.Y + 2)
             Assert.True(form.IsDisposed)
         End Using
     End Sub

@@ -14,7 +14,7 @@ Public Class TextFieldTests
         Using form = Host(field, other)
             field.Focus()
             Pump()
-            EditorInput.Type(field.UnderlyingTextBox, "-1a2.5.")
+            ControlInput.Type(field.UnderlyingTextBox, "-1a2.5.")
             Assert.Equal("-12.5", field.Text)
 
             field.Text = "abc"
@@ -107,7 +107,7 @@ Public Class TextFieldTests
             Assert.Equal("ABC", field.Text)
             field.Case = TextField.eCase.Normal
             field.Text = ""
-            EditorInput.Type(field.UnderlyingTextBox, "abcdefghij")
+            ControlInput.Type(field.UnderlyingTextBox, "abcdefghij")
             Assert.Equal("abcdefgh", field.Text)
         End Using
     End Sub
