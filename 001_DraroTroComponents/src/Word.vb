@@ -8,19 +8,19 @@ Public Class Word
     ''' Shared across all instances, so constructing another Word replaces this application and
     ''' disposing any instance quits it for all.
     ''' </summary>
-    Private Shared g As Object
+    Private Shared wordApplication As Object
 
     Public Sub New()
         Try
-            ' If Word cannot be started, the error is ignored and g stays Nothing, which
+            ' If Word cannot be started, the error is ignored and wordApplication stays Nothing, which
             ' WordIsInstalled reports as false.
-            g = CreateObject("Word.Application")
+            wordApplication = CreateObject("Word.Application")
         Catch ex As Exception
         End Try
     End Sub
 
     Public Shared Function WordIsInstalled() As Boolean
-        Return (Not g Is Nothing)
+        Return (Not wordApplication Is Nothing)
     End Function
 
     Public Shared Function BrowseForDocument() As String
@@ -37,14 +37,14 @@ Public Class Word
 
         If Not File.Exists(documentPath) Then Throw New Exception("File not found")
 
-        Dim wordobject As Object, htmlPath As String, fileInfo As New FileInfo(documentPath), filename As String, html As String
+        Dim document As Object, htmlPath As String, fileInfo As New FileInfo(documentPath), filename As String, html As String
 
         ' Only the last extension is removed, so "report.v2.doc" gives "report.v2"; a name
         ' with no dot makes Substring throw.
         filename = fileInfo.Name.Substring(0, fileInfo.Name.LastIndexOf("."))
 
         Try
-            wordobject = g.Documents.Open(documentPath)
+            document = wordApplication.Documents.Open(documentPath)
 
         Catch ex As Exception
             Throw New Exception("Error opening Word document", ex)
@@ -58,8 +58,8 @@ Public Class Word
         Try
 
             ' 8 is Word's HTML save format.
-            wordobject.SaveAs(htmlPath, 8)
-            wordobject.Close(False)
+            document.SaveAs(htmlPath, 8)
+            document.Close(False)
 
             html = File.ReadAllText(htmlPath)
 
@@ -77,13 +77,13 @@ Public Class Word
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
 
         If Not Me.disposedValue Then
-            If Not g Is Nothing Then
+            If Not wordApplication Is Nothing Then
                 Try
 
                     ' Turning alerts off keeps Quit from waiting on a dialog.
-                    g.DisplayAlerts = 0
-                    g.Quit()
-                    g = Nothing
+                    wordApplication.DisplayAlerts = 0
+                    wordApplication.Quit()
+                    wordApplication = Nothing
                 Catch ex As Exception
 
                 End Try

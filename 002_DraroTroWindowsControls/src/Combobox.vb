@@ -545,7 +545,7 @@ lIgnore:
         IgnoreFocusEvents = False
 
     End Sub
-    Private Sub Me_Validating(ByVal ByValsender As Object, ByVal e As Library.ValidatingEventArgs)
+    Private Sub Me_Validating(ByVal sender As Object, ByVal e As Library.ValidatingEventArgs)
         Dim ErrorText As String = "Please select an item from the list"
 
         If Me.LimitToList = True Then
@@ -581,10 +581,9 @@ lIgnore:
 
     End Sub
     ''' <summary>
-    ''' This handler runs on MouseDown despite its name. It keeps focus in the text box when the
-    ''' list is clicked.
+    ''' It keeps focus in the text box when the list is clicked.
     ''' </summary>
-    Private Sub _listBox_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles _listBox.MouseDown
+    Private Sub _listBox_MouseDown(ByVal sender As Object, ByVal e As EventArgs) Handles _listBox.MouseDown
         txtCombo.TextBox.Focus()
     End Sub
     Public Sub New()

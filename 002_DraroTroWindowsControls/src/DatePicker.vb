@@ -629,10 +629,10 @@ Public Class DatePicker
     ''' The editor covers the year title: four pixels wider, one pixel left and four pixels up.
     ''' </summary>
     Private Sub PositionYearTextBox()
-        Dim MonthText As Rectangle = GetYearRectangle()
-        YearTextBox.Width = (MonthText.Size.Width + 4)
-        YearTextBox.Left = (MonthText.Location.X - 1)
-        YearTextBox.Top = (MonthText.Location.Y - 4)
+        Dim yearRectangle As Rectangle = GetYearRectangle()
+        YearTextBox.Width = (yearRectangle.Size.Width + 4)
+        YearTextBox.Left = (yearRectangle.Location.X - 1)
+        YearTextBox.Top = (yearRectangle.Location.Y - 4)
     End Sub
 
 #End Region
@@ -825,12 +825,12 @@ Public Class DatePicker
                 Dim bubblePadding As Integer = GetBubblePadding()
                 Dim daySelectionPath As Drawing2D.GraphicsPath = daySelectionRectangle.GetRoundedRectangle(4, bubblePadding)
 
-                Using dayHoverBrush As New Drawing2D.LinearGradientBrush(daySelectionRectangle, Color.FromArgb(Me.DaysImageOpacity, DefaultSelectedTopColor), Color.FromArgb(Me.DaysImageOpacity, DefaultSelectedBottomColor), 90.0F)
-                    graphics.FillPath(dayHoverBrush, daySelectionPath)
+                Using daySelectionBrush As New Drawing2D.LinearGradientBrush(daySelectionRectangle, Color.FromArgb(Me.DaysImageOpacity, DefaultSelectedTopColor), Color.FromArgb(Me.DaysImageOpacity, DefaultSelectedBottomColor), 90.0F)
+                    graphics.FillPath(daySelectionBrush, daySelectionPath)
                 End Using
 
-                Using dayHoverPen As New Pen(Color.FromArgb(Me.DaysImageOpacity, DefaultSelectedBorderColor))
-                    graphics.DrawPath(dayHoverPen, daySelectionPath)
+                Using daySelectionPen As New Pen(Color.FromArgb(Me.DaysImageOpacity, DefaultSelectedBorderColor))
+                    graphics.DrawPath(daySelectionPen, daySelectionPath)
                 End Using
 
                 daySelectionPath.Dispose()
@@ -907,8 +907,8 @@ Public Class DatePicker
                 graphics.FillPath(monthSelectionBrush, monthSelectionPath)
             End Using
 
-            Using dayHoverPen As New Pen(Color.FromArgb(Me.MonthsImageOpacity, DefaultSelectedBorderColor))
-                graphics.DrawPath(dayHoverPen, monthSelectionPath)
+            Using monthSelectionPen As New Pen(Color.FromArgb(Me.MonthsImageOpacity, DefaultSelectedBorderColor))
+                graphics.DrawPath(monthSelectionPen, monthSelectionPath)
             End Using
 
             monthSelectionPath.Dispose()
@@ -937,8 +937,8 @@ Public Class DatePicker
                     graphics.FillPath(monthHoverBrush, monthHoverPath)
                 End Using
 
-                Using dayHoverPen As New Pen(Color.FromArgb(Me.MonthsImageOpacity, DefaultHighlightBorderColor))
-                    graphics.DrawPath(dayHoverPen, monthHoverPath)
+                Using monthHoverPen As New Pen(Color.FromArgb(Me.MonthsImageOpacity, DefaultHighlightBorderColor))
+                    graphics.DrawPath(monthHoverPen, monthHoverPath)
                 End Using
 
                 monthHoverPath.Dispose()
@@ -993,17 +993,14 @@ Public Class DatePicker
 #Region "Standards"
 
     Private Function GetHeaderRectangle() As Rectangle
-        Dim newRectangle As New Rectangle(0, 0, Me.Width, HeaderHeight)
-        Return newRectangle
+        Return New Rectangle(0, 0, Me.Width, HeaderHeight)
     End Function
     Private Function GetDayPanelRectangle() As Rectangle
-        Dim newRectangle As New Rectangle(0, HeaderHeight, Me.Width, DayPanelHeight)
-        Return newRectangle
+        Return New Rectangle(0, HeaderHeight, Me.Width, DayPanelHeight)
     End Function
 
     Private Function GetFooterRectangle() As Rectangle
-        Dim newRectangle As New Rectangle(0, Me.Height - FooterHeight, Me.Width, FooterHeight)
-        Return newRectangle
+        Return New Rectangle(0, Me.Height - FooterHeight, Me.Width, FooterHeight)
     End Function
 
 
@@ -1027,16 +1024,14 @@ Public Class DatePicker
         Dim TitleSize As SizeF = MeasureText(String.Format("{0} {1}", GetMonthText, GetYearText))
         Dim Left As Single = ((Me.Width - TitleSize.Width) / 2)
         Dim Top As Single = ((HeaderHeight - TitleSize.Height) / 2)
-        Dim newRectangle As New Rectangle(Left, Top, TitleSize.Width, TitleSize.Height)
-        Return newRectangle
+        Return New Rectangle(Left, Top, TitleSize.Width, TitleSize.Height)
     End Function
 
     Private Function GetMonthRectangle() As Rectangle
         Dim TitleRectangle As RectangleF = GetTitleRectangle()
         Dim MonthSize As SizeF = MeasureText(GetMonthText)
 
-        Dim newRectangle As New Rectangle(TitleRectangle.Left, TitleRectangle.Top, MonthSize.Width, MonthSize.Height)
-        Return newRectangle
+        Return New Rectangle(TitleRectangle.Left, TitleRectangle.Top, MonthSize.Width, MonthSize.Height)
     End Function
 
     Private Function GetYearRectangle() As Rectangle
@@ -1044,8 +1039,7 @@ Public Class DatePicker
         Dim MonthSize As SizeF = MeasureText(GetMonthText)
         Dim YearSize As SizeF = MeasureText(GetYearText)
 
-        Dim newRectangle As New Rectangle(TitleRectangle.Left + MonthSize.Width, TitleRectangle.Top, YearSize.Width, YearSize.Height)
-        Return newRectangle
+        Return New Rectangle(TitleRectangle.Left + MonthSize.Width, TitleRectangle.Top, YearSize.Width, YearSize.Height)
     End Function
 
 
@@ -1075,8 +1069,7 @@ Public Class DatePicker
     Protected Overrides Function GetNavLeftRectangle() As Rectangle
         Dim NavPadding As Integer = GetNavPadding()
 
-        Dim newRectangle As New Rectangle(NavPadding, NavPadding, NavLeftOffImage.Width, NavLeftOffImage.Height)
-        Return newRectangle
+        Return New Rectangle(NavPadding, NavPadding, NavLeftOffImage.Width, NavLeftOffImage.Height)
     End Function
 
     ''' <summary>

@@ -176,7 +176,7 @@ Partial Public Class DateTimePicker
     End Sub
 
 
-    Private Sub Me_Validating(ByValsender As Object, ByVal e As ValidatingEventArgs)
+    Private Sub Me_Validating(sender As Object, ByVal e As ValidatingEventArgs)
         RaiseEvent Validating(Me, e)
     End Sub
 

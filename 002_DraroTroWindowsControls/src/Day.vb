@@ -78,7 +78,7 @@ Public Class Day
         End If
 
         ' Row = Int((day of month + offset) / 7); with an offset of 2, day 5 gives row 1.
-        Dim Day As Integer = DayNumber(DateSerial(Calendar.ActiveYear, Calendar.ActiveMonth, 1)) - 1
+        Dim firstDayOffset As Integer = DayNumber(DateSerial(Calendar.ActiveYear, Calendar.ActiveMonth, 1)) - 1
         Dim Row As Integer
 
         Dim TheDate As Date = [Date]
@@ -87,7 +87,7 @@ Public Class Day
             TheDate = DateSerial(Calendar.ActiveYear, Calendar.ActiveMonth, Date.DaysInMonth(Calendar.ActiveYear, Calendar.ActiveMonth))
         End If
 
-        Row = Int((TheDate.Day + Day) / 7)
+        Row = Int((TheDate.Day + firstDayOffset) / 7)
         Return Row
     End Function
 

@@ -1029,7 +1029,7 @@ Imports DraroTro.Library.Animation
     ''' resolved at runtime and must exist on whatever is passed in.
     ''' </summary>
     Private Sub DockToFooter(ByVal Control As Object)
-        ' This is pretty ugly, but we want Lazy binding for Height property
+        ' This is pretty ugly, but we want late binding for Height property
         If Control.Parent Is footer Then Return
         If Control Is footer Then Return
         If Control IsNot picBusy Then
