@@ -554,8 +554,7 @@ Public MustInherit Class BaseCalendarControl
     End Function
 
     Protected Function GetSelectedDay() As Day
-        Dim SelectedDay As Day = Days.Where(Function(day As Day) day.Selected).FirstOrDefault
-        Return SelectedDay
+        Return Days.Where(Function(day As Day) day.Selected).FirstOrDefault
     End Function
 
     Protected Function GetActiveDateSerial() As Date

@@ -297,7 +297,7 @@ Public Class ComboList
 
         ' Default row height. MeasureItem hands it to every row, and GetListIndex and
         ' GetListHeight rely on all rows sharing it.
-        ItemHeight = 22
+        ItemHeight = Styles.ControlRendering.DefaultListItemHeight
 
         SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
@@ -337,7 +337,7 @@ Public Class ComboList
         ' highlight, and any other value falls to the white fill.
         If e.State = DrawItemState.Focus + DrawItemState.Selected Or _
         e.State = DrawItemState.Selected _
-        Or e.State = 385 Or e.State = 401 Then
+        Or e.State = DrawItemState.Selected + DrawItemState.Inactive + DrawItemState.NoAccelerator Or e.State = DrawItemState.Focus + DrawItemState.Selected + DrawItemState.Inactive + DrawItemState.NoAccelerator Then
 
             Dim path As Drawing2D.GraphicsPath = GetHighlightPath(ProposedBounds)
 
@@ -834,7 +834,7 @@ Public Class ComboList
                         FilteredList = TempList
                         Listbox1.DataSource = (FilteredList)
                         ' This throws when nothing matched, and the function then returns Nothing.
-                        MyObject = CType(FilteredList(0), Object)
+                        MyObject = FilteredList(0)
 
                         IsFiltered = True
 
@@ -883,8 +883,7 @@ Public Class ComboList
     Private Function GetHighLightRectangle(ByVal rectangle As Rectangle) As Rectangle
         ' Insets 2 pixels on each side. A row 140 wide gives a rectangle 136 wide starting 2
         ' pixels in.
-        Dim Bounds As New Rectangle(rectangle.X + 2, rectangle.Y, rectangle.Width - 4, rectangle.Height)
-        Return Bounds
+        Return New Rectangle(rectangle.X + 2, rectangle.Y, rectangle.Width - 4, rectangle.Height)
     End Function
 
     Private Function GetHighlightPath(ByVal rectangle As Rectangle) As System.Drawing.Drawing2D.GraphicsPath
@@ -945,12 +944,9 @@ Public Class ComboList
     End Function
 
     Friend Function GetSelectedItem() As ListItem
-        Dim item As ListItem
         ' -1 means nothing is selected, so no ListItem is built.
         If SelectedIndex = -1 Then Return Nothing
-        item = GetListItem(SelectedIndex)
-
-        Return item
+        Return GetListItem(SelectedIndex)
     End Function
 
     Friend Function GetListItem(ByVal index As Integer) As ListItem
@@ -974,9 +970,9 @@ Public Class ComboList
 
                 Try
                     If IsFiltered Then
-                        item = CType(FilteredList(index), Object)
+                        item = FilteredList(index)
                     Else
-                        item = CType(DataList(index), Object)
+                        item = DataList(index)
                     End If
                 Catch ex As Exception
                     'index out of range
@@ -1014,12 +1010,12 @@ Public Class ComboList
                 Dim item As Object
                 If IsFiltered Then
                     Try
-                        item = CType(FilteredList(index), Object)
+                        item = FilteredList(index)
                     Catch ex As Exception
                         'index out of range
                     End Try
                 Else
-                    item = CType(DataList(index), Object)
+                    item = DataList(index)
                 End If
 
                 Return SharedFunctions.GetProperty(item, ValueMember)

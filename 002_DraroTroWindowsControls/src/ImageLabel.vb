@@ -418,7 +418,7 @@ Public Class ImageLabel
 
     Protected Overridable Function GetFixedHeight() As Integer
 
-        If Image Is Nothing Then Return 13
+        If Image Is Nothing Then Return Styles.ControlRendering.DefaultLabelHeight
         Return FixedHeight
 
     End Function

@@ -213,9 +213,7 @@ ToolboxBitmap(GetType(LayoutItem), "LayoutItem.bmp")> Public Class LayoutItem
     <ComVisible(True)> Public Overloads ReadOnly Property Padding() As Padding
         Get
 
-            Dim a As New Padding(4)
-
-            Return a
+            Return New Padding(4)
 
         End Get
     End Property
@@ -548,7 +546,7 @@ ToolboxBitmap(GetType(LayoutItem), "LayoutItem.bmp")> Public Class LayoutItem
         ' Every change disposes the previous ToolTip and builds a new one.
         ClearToolTip()
         ToolTip = New ToolTip()
-        ToolTip.SetToolTip(DirectCast(Me, Control), Body)
+        ToolTip.SetToolTip(Me, Body)
         ToolTip.ToolTipTitle = Title
         ToolTip.ToolTipIcon = Icon
     End Sub
@@ -619,7 +617,7 @@ ToolboxBitmap(GetType(LayoutItem), "LayoutItem.bmp")> Public Class LayoutItem
         Else
             ' Width adds 8 (4 per side). The caption is centred in the field height: text 15 high
             ' gives y = 4.5, which Rectangle.Round makes 4.
-            Dim textRectangle As RectangleF = New RectangleF(0, (GetFieldHeight() - GetTextSize.Height) / 2, GetLabelWidth() + Me.Padding.Size.Width, Fix(GetTextSize.Height))
+            Dim textRectangle As RectangleF = New RectangleF(0, (GetFieldHeight() - GetTextSize.Height) / 2, GetLabelWidth() + Me.Padding.Size.Width, GetTextSize.Height)
             Return Rectangle.Round(textRectangle)
         End If
 
@@ -635,8 +633,8 @@ ToolboxBitmap(GetType(LayoutItem), "LayoutItem.bmp")> Public Class LayoutItem
         Dim FieldHeight As Integer = 24
         If LabelPosition = eLabelPosition.Left Then Return FieldHeight
 
-        Dim ControlHeight As Integer = 13
-        FieldHeight += ControlHeight
+        Dim captionHeight As Integer = Styles.ControlRendering.DefaultLabelHeight
+        FieldHeight += captionHeight
         FieldHeight += 4
         Return FieldHeight
 

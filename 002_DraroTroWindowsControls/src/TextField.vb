@@ -974,7 +974,7 @@ Imports System.Runtime.InteropServices
                 ' the length message. AllowNullValue is checked only for Text fields.
                 If MinLength > 0 Then
                     If Text.Length() < MinLength Then
-                        ValidationResult.Description = "Text must contain at least " & CStr(CInt(MinLength)) & " characters"
+                        ValidationResult.Description = "Text must contain at least " & CStr(MinLength) & " characters"
                         Return ValidationResult
                     End If
                 End If
