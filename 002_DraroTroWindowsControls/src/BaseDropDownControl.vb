@@ -86,9 +86,9 @@ Imports DraroTro.Library.Extensions
                 End If
                 If value Then
                     ' The fade-out is given twice the value of the fade-in.
-                    Animator.Animate(Me, "OnImageOpacity", 1, 150)
+                    Animator.Animate(Me, "OnImageOpacity", 1, Styles.ControlRendering.DefaultFadeInTime)
                 Else
-                    Animator.Animate(Me, "OnImageOpacity", 0, 300)
+                    Animator.Animate(Me, "OnImageOpacity", 0, Styles.ControlRendering.DefaultFadeOutTime)
                 End If
             End If
         End Set
@@ -138,7 +138,6 @@ Imports DraroTro.Library.Extensions
             ' The animator sets this property by its name string, so renaming it stops the fade.
             ' Each step repaints only the arrow rectangle.
             _OnImageOpacity = value
-            'Refresh the editor but not the arrow rectangle
             Me.Invalidate(GetDropDownArrowRectangle())
         End Set
     End Property
@@ -281,10 +280,10 @@ Imports DraroTro.Library.Extensions
         'Clear the background
         e.Graphics.Clear(Drawing.Color.White)
         'Draw a border
-        Dim BackColor As Drawing.Color
+        Dim borderDrawColor As Drawing.Color
         ' Requires TextField to be set.
-        If Focused Or TextField.Focused Then BackColor = FocusBorderColor Else BackColor = BorderColor
-        Windows.Forms.ControlPaint.DrawBorder(e.Graphics, New Drawing.Rectangle(0, 0, Width, Height), BackColor, Windows.Forms.ButtonBorderStyle.Solid)
+        If Focused Or TextField.Focused Then borderDrawColor = FocusBorderColor Else borderDrawColor = BorderColor
+        Windows.Forms.ControlPaint.DrawBorder(e.Graphics, New Drawing.Rectangle(0, 0, Width, Height), borderDrawColor, Windows.Forms.ButtonBorderStyle.Solid)
         'Draw the dropdown button area
         Dim rect As Drawing.Rectangle = GetDropDownArrowRectangle()
         ' DropDownOffImage must be set before the first paint, or DrawImage throws.

@@ -163,9 +163,9 @@ Public Class CollapsiblePanel
             If value Then
                 ' The property is named by string, so renaming ArrowOpacity must update both
                 ' calls. Fading in uses 150 against 300 for fading out.
-                ButtonAnimator.Animate(Me, "ArrowOpacity", 255, 150)
+                ButtonAnimator.Animate(Me, "ArrowOpacity", 255, Styles.ControlRendering.DefaultFadeInTime)
             Else
-                ButtonAnimator.Animate(Me, "ArrowOpacity", 0, 300)
+                ButtonAnimator.Animate(Me, "ArrowOpacity", 0, Styles.ControlRendering.DefaultFadeOutTime)
             End If
 
         End Set
@@ -241,9 +241,9 @@ Public Class CollapsiblePanel
                     ' Centred vertically in the header. A 16-pixel icon in a 28-pixel header gives
                     ' a Y of 6. With Right anchoring the icon moves to the right edge because the
                     ' button takes the left side.
-                    Return New Rectangle(Width - Icon.Width - 4, (GetTopRectangle.Height - Icon.Height) / 2, Icon.Width, Icon.Height)
+                    Return New Rectangle(Width - Icon.Width - IconPadding, (GetTopRectangle.Height - Icon.Height) / 2, Icon.Width, Icon.Height)
                 Else
-                    Return New Rectangle(4, (GetTopRectangle.Height - Icon.Height) / 2, Icon.Width, Icon.Height)
+                    Return New Rectangle(IconPadding, (GetTopRectangle.Height - Icon.Height) / 2, Icon.Width, Icon.Height)
                 End If
             Else
                 Return New Rectangle(0, 0, 0, 0)
@@ -351,7 +351,7 @@ Public Class CollapsiblePanel
 #Region "Methods"
 
 #Region "Events"
-    Private Sub LayoutPanel_MouseClick(sender As Object, e As MouseEventArgs) Handles Me.MouseClick
+    Private Sub CollapsiblePanel_MouseClick(sender As Object, e As MouseEventArgs) Handles Me.MouseClick
 
 
         ' The button responds only to a left click inside the arrow area, and only while the panel
@@ -369,7 +369,7 @@ Public Class CollapsiblePanel
         ' otherwise stay lit.
         CollapseButtonMouseOn = False
     End Sub
-    Private Sub LayoutPanel_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub CollapsiblePanel_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
         If (Not Collapsible) Then Exit Sub
         If GetArrowRectangle.Contains(e.Location) Then
             CollapseButtonMouseOn = True
@@ -401,12 +401,12 @@ Public Class CollapsiblePanel
         If (Icon IsNot Nothing) And (Not Collapsed) Then
             e.Graphics.DrawImage(Icon, IconRectangle)
         End If
-        Dim Coll As Rectangle = GetArrowRectangle.Extend(1)
+        Dim buttonRectangle As Rectangle = GetArrowRectangle.Extend(1)
         If Collapsible Then
             ' Only the button's rounded background and border fade with ArrowOpacity. The arrow
             ' image below is drawn at full strength whenever Collapsible is True.
-            Using ArrowBrush As New LinearGradientBrush(Coll, Color.FromArgb(ArrowOpacity, CollapseButtonTopColor), Color.FromArgb(ArrowOpacity, CollapseButtonBottomColor), LinearGradientMode.Vertical)
-                Using RoundRectangle = MyGraphics.GetRoundedRectangle(Coll, 3, 1)
+            Using ArrowBrush As New LinearGradientBrush(buttonRectangle, Color.FromArgb(ArrowOpacity, CollapseButtonTopColor), Color.FromArgb(ArrowOpacity, CollapseButtonBottomColor), LinearGradientMode.Vertical)
+                Using RoundRectangle = MyGraphics.GetRoundedRectangle(buttonRectangle, 3, 1)
                     e.Graphics.FillPath(ArrowBrush, RoundRectangle)
                     ' Set after the fill, so the fill is not antialiased but the border and
                     ' everything drawn later in this paint are.
@@ -511,22 +511,22 @@ Public Class CollapsiblePanel
         CaptureOriginalSize()
         Select Case Orientation
             Case eOrientation.Vertical
-                Dim torun As Integer = GetCollapsedSize.Width
-                Animator.Animate(Me, "Width", torun, 200)
+                Dim targetWidth As Integer = GetCollapsedSize.Width
+                Animator.Animate(Me, "Width", targetWidth, 200)
             Case Else
-                Dim torun As Integer = GetCollapsedSize.Height
-                Animator.Animate(Me, "Height", torun, 200)
+                Dim targetHeight As Integer = GetCollapsedSize.Height
+                Animator.Animate(Me, "Height", targetHeight, 200)
         End Select
     End Sub
     Private Sub AnimateExpand()
         Select Case Orientation
             Case eOrientation.Vertical
-                Dim torun As Integer = OriginalSize.Width
+                Dim targetWidth As Integer = OriginalSize.Width
                 ' Expansion is given a far smaller duration value than collapse, which uses 200.
-                Animator.Animate(Me, "Width", torun, 10)
+                Animator.Animate(Me, "Width", targetWidth, 10)
             Case Else
-                Dim torun As Integer = OriginalSize.Height
-                Animator.Animate(Me, "Height", torun, 10)
+                Dim targetHeight As Integer = OriginalSize.Height
+                Animator.Animate(Me, "Height", targetHeight, 10)
         End Select
 
     End Sub

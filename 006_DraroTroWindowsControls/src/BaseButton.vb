@@ -29,7 +29,7 @@ Imports DraroTro.Library
     Public MustOverride Property ButtonPressedImage() As Image
 
     <ComponentModel.Description("Setting the fixed width fixes prevents users from changing the width of the button. Can be used to achieve uniformity in the appearance of buttons. Set to zero to disable")>
-    Public Property FixedWidth As Integer = 100
+    Public Property FixedWidth As Integer = Styles.ControlRendering.DefaultButtonWidth
 
     <ComponentModel.Description("The action value (Internal use)")>
     Public Property Action As Integer
@@ -94,10 +94,10 @@ Imports DraroTro.Library
                     _ButtonState = value
                     ' The property is passed by name as a string, so renaming HoverOpacity breaks
                     ' this without a compile error.
-                    Animator.Animate(Me, "HoverOpacity", 0, 300)
+                    Animator.Animate(Me, "HoverOpacity", 0, Styles.ControlRendering.DefaultFadeOutTime)
                 ElseIf value = eButtonState.Hover AndAlso _ButtonState = eButtonState.Normal Then ' -- Do fade animation
                     _ButtonState = value
-                    Animator.Animate(Me, "HoverOpacity", 255, 150)
+                    Animator.Animate(Me, "HoverOpacity", 255, Styles.ControlRendering.DefaultFadeInTime)
                 Else
                     _ButtonState = value
                     Invalidate()
@@ -203,8 +203,8 @@ Imports DraroTro.Library
             If Enabled Then
                 e.Graphics.DrawImage(Image, GetImageRectangle)
             Else
-                Dim grayscaleName As Image = ImageProcessor.ConvertToGrayscale(Image)
-                MyGraphics.DrawImage(e.Graphics, grayscaleName, GetImageRectangle, , 0.5)
+                Dim grayscaleImage As Image = ImageProcessor.ConvertToGrayscale(Image)
+                MyGraphics.DrawImage(e.Graphics, grayscaleImage, GetImageRectangle, , 0.5)
             End If
         End If
 
@@ -393,21 +393,19 @@ Imports DraroTro.Library
 
     Protected Function GetLeftRectangle() As Rectangle
         ' Uses the image height rather than the control height; Resize makes the two equal.
-        Dim result As New Rectangle(0, 0, 24, ButtonImage.Height)
-        Return result
+        Return New Rectangle(0, 0, Styles.ControlRendering.DefaultImageSliceWidth, ButtonImage.Height)
     End Function
 
     Protected Function GetMidRectangle() As Rectangle
         ' The middle is one pixel wider than the gap. With Width 100 it spans 24 to 77 while the
         ' right cap starts at 76, so no seam shows; the right cap is drawn last and covers the
         ' overlap.
-        Dim midRectangle As RectangleF = New RectangleF(24, 0, Width - 48 + 1, ButtonImage.Height)
+        Dim midRectangle As RectangleF = New RectangleF(Styles.ControlRendering.DefaultImageSliceWidth, 0, Width - 2 * Styles.ControlRendering.DefaultImageSliceWidth + 1, ButtonImage.Height)
         Return Rectangle.Round(midRectangle)
     End Function
 
     Protected Function GetRightRectangle() As Rectangle
-        Dim result As New Rectangle(Width - 24, 0, 24, ButtonImage.Height)
-        Return result
+        Return New Rectangle(Width - Styles.ControlRendering.DefaultImageSliceWidth, 0, Styles.ControlRendering.DefaultImageSliceWidth, ButtonImage.Height)
     End Function
 
     Protected Function GetImageRectangle() As Rectangle

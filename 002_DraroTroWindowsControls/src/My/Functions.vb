@@ -273,7 +273,7 @@ Namespace My
             End If
             ' All three slices use a fixed width of 24 pixels and the full image height. The left
             ' part always starts at x = 0.
-            Return ImageProcessor.CutOut(image, 0, 0, 24, image.Height)
+            Return ImageProcessor.CutOut(image, 0, 0, Styles.ControlRendering.DefaultImageSliceWidth, image.Height)
         End Function
 
         ' Gets the middle image from a 3-part image
@@ -286,7 +286,7 @@ Namespace My
             ' 38 to 61. CInt rounds halves to even, so width 101 gives 38.5, rounded to 38, and
             ' width 103 gives 39.5, rounded to 40. Images narrower than 24 pixels give a negative
             ' x.
-            Return ImageProcessor.CutOut(image, CInt((image.Width - 24) / 2), 0, 24, image.Height)
+            Return ImageProcessor.CutOut(image, CInt((image.Width - Styles.ControlRendering.DefaultImageSliceWidth) / 2), 0, Styles.ControlRendering.DefaultImageSliceWidth, image.Height)
         End Function
 
         ' Gets the right image from a 3-part image
@@ -297,7 +297,7 @@ Namespace My
             End If
             ' The strip ends at the right edge. Example: width 100 gives x = 76, covering 76 to
             ' 99. Images narrower than 24 pixels give a negative x.
-            Return ImageProcessor.CutOut(image, image.Width - 24, 0, 24, image.Height)
+            Return ImageProcessor.CutOut(image, image.Width - Styles.ControlRendering.DefaultImageSliceWidth, 0, Styles.ControlRendering.DefaultImageSliceWidth, image.Height)
         End Function
 
         ''' <summary>
