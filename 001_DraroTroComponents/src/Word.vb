@@ -12,8 +12,8 @@ Public Class Word
 
     Public Sub New()
         Try
-            ' If Word cannot be started, the error is ignored and wordApplication stays Nothing, which
-            ' WordIsInstalled reports as false.
+            ' If Word cannot be started, the error is ignored and wordApplication stays Nothing,
+            ' which WordIsInstalled reports as false.
             wordApplication = CreateObject("Word.Application")
         Catch ex As Exception
         End Try
