@@ -10,7 +10,7 @@ Public Class Api
         Try
             ' A null class name makes FindWindow match on the window title alone.
             Dim lClassName As String = Nothing
-            Dim lhWnd As Long
+            Dim lhWnd As IntPtr
 
             '   Find the window.
             lhWnd = FindWindow(lClassName, ApplicationName)
@@ -28,11 +28,11 @@ Public Class Api
     End Sub
 
     ''' <param name="hWnd">Window to open</param>
-    Private Declare Function OpenIcon Lib "user32" (ByVal hWnd As Long) As Long
+    Private Declare Function OpenIcon Lib "user32" (ByVal hWnd As IntPtr) As Integer
 
     'Sets the tool window as the foreground window.
-    Private Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
+    Private Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As IntPtr) As Integer
 
     'This function needs to use to get the application window.
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Long
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
 End Class
