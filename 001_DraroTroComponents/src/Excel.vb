@@ -1,8 +1,9 @@
 Imports DraroTro.Library
 
 ''' <summary>
-''' Creates its own Excel instance on construction. Each export call adds one new workbook with one
-''' sheet per table, then either saves and closes it or leaves it open for the user.
+''' Creates its own Excel instance on construction, and again for an export after it was quit. Each
+''' export call adds one new workbook with one sheet per table, then either saves and closes it,
+''' quitting Excel when no workbook is left open, or leaves it open for the user.
 ''' </summary>
 Public Class Excel
 
@@ -109,6 +110,7 @@ Public Class Excel
 		Dim wbXL As Object
 		' A new workbook starts with Excel's default sheets. The exported sheets are inserted
 		' ahead of them.
+		If Application Is Nothing Then CreateExcelApplication()
 		wbXL = Application.Workbooks.Add(Type.Missing)
 
 		Dim Sht As Object
@@ -247,6 +249,10 @@ Public Class Excel
 			' access mode.
 			wbXL.SaveAs(OutputPath, xlWorkbookNormal, Type.Missing, Type.Missing, Type.Missing, Type.Missing, xlExclusive, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
 			wbXL.Close(True, Type.Missing, Type.Missing)
+			If Application.Workbooks.Count = 0 Then
+				Application.Quit()
+				DestoryExcelApplication()
+			End If
 
 			'---------------------------------------------------------------
 			' After using Excel you must always call GC.Collect

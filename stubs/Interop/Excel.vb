@@ -16,6 +16,13 @@ Namespace Excel
         Public ReadOnly Property ActiveWindow As New Window
 
         ''' <summary>
+        ''' Ends the application: its open workbooks are dropped unsaved.
+        ''' </summary>
+        Public Sub Quit()
+            Workbooks.Items.Clear()
+        End Sub
+
+        ''' <summary>
         ''' The range that spans both ranges, on the sheet of the first.
         ''' </summary>
         Public Function Range(cell1 As Range, cell2 As Range) As Range
@@ -30,6 +37,12 @@ Namespace Excel
 
     Public Class Workbooks
         Friend ReadOnly Items As New List(Of Workbook)
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
 
         Public Function Add(Optional template As Object = Nothing) As Workbook
             Dim book As New Workbook(Me)
