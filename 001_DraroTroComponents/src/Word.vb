@@ -5,12 +5,20 @@ Public Class Word
     Implements IDisposable
 
     ''' <summary>
-    ''' Shared across all instances, so constructing another Word replaces this application and
-    ''' disposing any instance quits it for all.
+    ''' Shared across all instances, so constructing another Word quits and replaces this
+    ''' application, and disposing any instance quits it for all.
     ''' </summary>
     Private Shared wordApplication As Object
 
     Public Sub New()
+        If Not wordApplication Is Nothing Then
+            Try
+                wordApplication.DisplayAlerts = 0
+                wordApplication.Quit()
+            Catch ex As Exception
+            End Try
+            wordApplication = Nothing
+        End If
         Try
             ' If Word cannot be started, the error is ignored and wordApplication stays Nothing,
             ' which WordIsInstalled reports as false.
@@ -40,8 +48,8 @@ Public Class Word
         Dim document As Object, htmlPath As String, fileInfo As New FileInfo(documentPath), filename As String, html As String
 
         ' Only the last extension is removed, so "report.v2.doc" gives "report.v2"; a name
-        ' with no dot makes Substring throw.
-        filename = fileInfo.Name.Substring(0, fileInfo.Name.LastIndexOf("."))
+        ' with no dot is kept whole.
+        filename = Path.GetFileNameWithoutExtension(fileInfo.Name)
 
         Try
             document = wordApplication.Documents.Open(documentPath)
@@ -64,6 +72,10 @@ Public Class Word
             html = File.ReadAllText(htmlPath)
 
         Catch ex As Exception
+            Try
+                document.Close(False)
+            Catch closeEx As Exception
+            End Try
             Throw New Exception("Error converting Word Document to html file.", ex)
 
         End Try
