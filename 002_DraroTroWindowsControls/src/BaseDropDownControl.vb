@@ -353,6 +353,7 @@ Imports DraroTro.Library.Extensions
         ' Turned off so the parent form does not see keys such as Escape and Return first while
         ' the list is open.
         DisableParentKeyPreview()
+        RemoveHandler DropDownForm.FormClosed, AddressOf DropDownForm_Closed
         AddHandler DropDownForm.FormClosed, AddressOf DropDownForm_Closed
         DropDownForm.Show()
         ' Takes focus back to the text box, so typing carries on while the list is shown. Focusing
