@@ -177,6 +177,7 @@ Public MustInherit Class BaseDropDownForm
         Else
             FadeIn()
         End If
+        If _ParentForm IsNot Nothing Then RemoveHandler _ParentForm.Deactivate, AddressOf _ParentForm_Deactivate
         ParentForm = ParentControl.GetParentForm
         ' ParentForm is assigned on every show; its Move event then repositions and hides the
         ' drop-down.
