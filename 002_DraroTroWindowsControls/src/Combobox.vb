@@ -776,8 +776,8 @@ lIgnore:
         comboList.SelectCurrentItem()
     End Sub
     Private Function GetValueFromText(Text As String) As Object
-        ' Returns "" when there is no data source or no match. Returns Nothing as soon as a row
-        ' with a DBNull display value is reached, even if a later row would match.
+        ' Returns "" when there is no data source or no match. Rows with a DBNull display value
+        ' are skipped.
         If DataSource Is Nothing Then Return ""
 
         If Me.DataSourceType = eDataSourceType.DataTable Then
@@ -788,7 +788,7 @@ lIgnore:
             Dim lRows As DataRowCollection = DataTable.Rows
 
             For Each dr As DataRow In lRows
-                If dr(DisplayMember) Is DBNull.Value Then Return Nothing
+                If dr(DisplayMember) Is DBNull.Value Then Continue For
                 If dr(DisplayMember) = Text Then Return dr(ValueMember)
             Next
 
