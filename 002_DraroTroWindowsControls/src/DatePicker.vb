@@ -368,7 +368,7 @@ Public Class DatePicker
         End If
     End Sub
 
-    Private Sub _YearTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub _YearTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles _YearTextBox.LostFocus
         YearTextBox.Visible = False
     End Sub
 
