@@ -37,8 +37,8 @@ Public Class Day
     <System.Runtime.InteropServices.ComVisible(True)> _
     Public ReadOnly Property IsInCurrentMonth As Boolean
         Get
-            ' Compares the month only, not the year.
-            Return ([Date].Month = Today.Month)
+            ' Compares both the month and the year.
+            Return ([Date].Month = Today.Month AndAlso [Date].Year = Today.Year)
         End Get
     End Property
 
