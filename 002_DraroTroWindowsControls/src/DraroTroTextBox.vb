@@ -24,6 +24,7 @@ Friend Overloads Property IsPassword() As Boolean
         IsPassword = _IsPassword
     End Get
     Set(ByVal Value As Boolean)
+        If Value AndAlso Not _IsPassword Then _PlainFont = MyBase.Font
         _IsPassword = Value
         If Value = True Then
             PasswordChar = ChrW(&H68)
@@ -32,8 +33,13 @@ Friend Overloads Property IsPassword() As Boolean
             PasswordChar = ChrW(&H0)
         End If
         ' Passes the font the getter now returns to the base control, so the display follows
-        ' the new password state.
-        Me.Font = Me.Font
+        ' the new password state; turning masking off restores the font held before it.
+        If Not Value AndAlso _PlainFont IsNot Nothing Then
+            MyBase.Font = _PlainFont
+            _PlainFont = Nothing
+        Else
+            Me.Font = Me.Font
+        End If
     End Set
 End Property
 
@@ -42,7 +48,10 @@ Public Overrides Property Font() As System.Drawing.Font
     Get
         If Me.IsPassword Then
             ' Keeps the base size, so the masked text is drawn at the same size.
-            Return New System.Drawing.Font("Marlett", MyBase.Font.Size)
+            If _PasswordFont Is Nothing OrElse _PasswordFont.Size <> MyBase.Font.Size Then
+                _PasswordFont = New System.Drawing.Font("Marlett", MyBase.Font.Size)
+            End If
+            Return _PasswordFont
         Else
             Return MyBase.Font
         End If
@@ -82,6 +91,8 @@ End Function
 Private _BackspacePressed As Boolean
 Private _IsPassword As Boolean
 Private _IsComboBox As Boolean
+Private _PlainFont As System.Drawing.Font
+Private _PasswordFont As System.Drawing.Font
 #End Region
 
 End Class
