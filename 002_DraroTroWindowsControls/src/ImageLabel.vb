@@ -329,6 +329,7 @@ Public Class ImageLabel
 
         ' NoPrefix draws '&' literally instead of as a mnemonic.
         TextRenderer.DrawText(e.Graphics, Text, mainFont, GetTextRectangle, textColor, TextFormatFlags.NoPrefix Or TextFormatFlags.VerticalCenter)
+        If mainFont IsNot Font Then mainFont.Dispose()
 
     End Sub
 
