@@ -37,7 +37,7 @@ Public Class InputBox
     Public Function ShowInput(ByVal Message As String, ByVal Title As String) As String
         ' A separate InputBox is created and shown, so the instance this is called on stays
         ' hidden.
-        Dim InputBoxForm As New InputBox(Message, Title)
+        Using InputBoxForm As New InputBox(Message, Title)
         InputBoxForm.StartPosition = FormStartPosition.CenterParent
         InputBoxForm.ShowDialog()
         If InputBoxForm.Result = MessageResult.OK Then
@@ -47,6 +47,7 @@ Public Class InputBox
             ' this to detect a cancel.
             Throw New Exception("User cancelled")
         End If
+        End Using
     End Function
 
     Private Sub InputBox_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
