@@ -255,10 +255,10 @@ ToolboxBitmap(GetType(LayoutItem), "LayoutItem.bmp")> Public Class LayoutItem
     ''' <remarks></remarks>
     <ComVisible(True)> Public ReadOnly Property Editor() As DraroTro.Library.IControl
         Get
-            ' Returns Nothing when empty. DirectCast throws InvalidCastException when the control
-            ' held is an accepted type that does not implement IControl.
+            ' Returns Nothing when empty, and also when the control held is an accepted type that
+            ' does not implement IControl.
             If Controls.Count = 0 Then Return Nothing
-            Return DirectCast(Controls(0), Library.IControl)
+            Return TryCast(Controls(0), Library.IControl)
         End Get
     End Property
 
