@@ -309,143 +309,157 @@ Namespace My
         Public Shared Function MessageBox(ByVal Message As String) As MessageForm.MessageResult
             ' With no Buttons argument, the button set is whatever this MessageBox constructor
             ' chooses.
-            Dim msg As New MessageBox(Message, MessageForm.eMessageBoxType.Information)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = False
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, MessageForm.eMessageBoxType.Information)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = False
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, MessageType)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = False
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, MessageType)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = False
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, MessageType, Buttons)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = False
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, MessageType, Buttons)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = False
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons, ByVal Icon As Icon) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, MessageType, Buttons)
-            msg.StartPosition = FormStartPosition.CenterParent
-            ' ShowIcon is turned on only in the overloads that take an Icon. If Icon is Nothing,
-            ' the form falls back to its default icon.
-            msg.ShowIcon = True
-            msg.Icon = Icon
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, MessageType, Buttons)
+                msg.StartPosition = FormStartPosition.CenterParent
+                ' ShowIcon is turned on only in the overloads that take an Icon. If Icon is Nothing,
+                ' the form falls back to its default icon.
+                msg.ShowIcon = True
+                msg.Icon = Icon
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Icon As Icon) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, MessageType)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = True
-            msg.Icon = Icon
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, MessageType)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = True
+                msg.Icon = Icon
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String) As MessageForm.MessageResult
             ' The two-string constructor takes the title second, so the argument order matters
             ' here.
-            Dim msg As New MessageBox(Message, Title)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = False
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = False
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, Title, MessageType)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = False
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title, MessageType)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = False
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, Title, MessageType, Buttons)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = False
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title, MessageType, Buttons)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = False
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons, ByVal Icon As Icon) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, Title, MessageType, Buttons)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = True
-            msg.Icon = Icon
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title, MessageType, Buttons)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = True
+                msg.Icon = Icon
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Icon As Icon) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, Title, MessageType)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = True
-            msg.Icon = Icon
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title, MessageType)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = True
+                msg.Icon = Icon
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal Icon As Icon) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, Title)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = True
-            msg.Icon = Icon
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = True
+                msg.Icon = Icon
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
             ' When only buttons are given, the type is fixed to Information.
-            Dim msg As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Information, Buttons)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = False
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Information, Buttons)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = False
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal Buttons As MessageForm.MessageButtons, ByVal Icon As Icon) As MessageForm.MessageResult
-            Dim msg As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Information, Buttons)
-            msg.StartPosition = FormStartPosition.CenterParent
-            msg.ShowIcon = True
-            msg.Icon = Icon
-            msg.ShowDialog()
-            Return msg.Result
+            Using msg As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Information, Buttons)
+                msg.StartPosition = FormStartPosition.CenterParent
+                msg.ShowIcon = True
+                msg.Icon = Icon
+                msg.ShowDialog()
+                Return msg.Result
+            End Using
         End Function
 
         <ComVisible(True)> _
         Public Shared Function InputBox(ByVal Message As String, ByVal Title As String) As String
-            Dim ib As New InputBox(Message, Title)
-            ib.StartPosition = FormStartPosition.CenterParent
-            ib.ShowDialog()
+            Using ib As New InputBox(Message, Title)
+                ib.StartPosition = FormStartPosition.CenterParent
+                ib.ShowDialog()
 
-            If ib.Result = MessageForm.MessageResult.OK Then
-                Return ib.Value
-            Else
-                Throw New Exception("User cancelled")
-            End If
+                If ib.Result = MessageForm.MessageResult.OK Then
+                    Return ib.Value
+                Else
+                    Throw New Exception("User cancelled")
+                End If
+            End Using
 
         End Function
 
