@@ -139,6 +139,7 @@ Public Class ColumnPickerForm : Inherits System.Windows.Forms.Form
 
 	Public Overloads Sub Close()
 		' Disposes instead of hiding, so the same instance cannot be shown again.
+		Me.ParentForm = Nothing
 		Me.Dispose()
 	End Sub
 
