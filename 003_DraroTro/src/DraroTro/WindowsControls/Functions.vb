@@ -300,16 +300,17 @@ Public Class Functions
     ''' <param name="Message">Message to display to the user</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, MessageForm.eMessageBoxType.MB_INFORMATION)
-        ' CenterParent centres on the owner. ShowDialog without an owner takes the active window
-        ' as owner, so the dialog centres on whichever form is active.
-        f.StartPosition = FormStartPosition.CenterParent
-        ' The overloads that take no Icon hide the window icon, and those that take one show it.
-        f.ShowIcon = False
-        f.ShowDialog()
-        ' ShowDialog hides the modal form rather than disposing it, so Result can still be read
-        ' once it returns.
-        Return f.Result
+        Using f As New MessageBox(Message, MessageForm.eMessageBoxType.MB_INFORMATION)
+            ' CenterParent centres on the owner. ShowDialog without an owner takes the active window
+            ' as owner, so the dialog centres on whichever form is active.
+            f.StartPosition = FormStartPosition.CenterParent
+            ' The overloads that take no Icon hide the window icon, and those that take one show it.
+            f.ShowIcon = False
+            f.ShowDialog()
+            ' ShowDialog hides the modal form rather than disposing it, so Result can still be read
+            ' once it returns.
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified icon.</summary>
@@ -317,11 +318,12 @@ Public Class Functions
     ''' <param name="MessageType">Icon to display with the message</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, MessageType)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = False
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, MessageType)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = False
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified icon and buttons.</summary>
@@ -330,11 +332,12 @@ Public Class Functions
     ''' <param name="Buttons">The buttons to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, MessageType, Buttons)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = False
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, MessageType, Buttons)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = False
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified icon and buttons.</summary>
@@ -344,13 +347,14 @@ Public Class Functions
     ''' <param name="Icon">The icon to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons, ByVal Icon As System.Drawing.Icon) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, MessageType, Buttons)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = True
-        ' The caller's Icon replaces the form's window icon.
-        f.Icon = Icon
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, MessageType, Buttons)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = True
+            ' The caller's Icon replaces the form's window icon.
+            f.Icon = Icon
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified icon and buttons.</summary>
@@ -359,12 +363,13 @@ Public Class Functions
     ''' <param name="Icon">The icon to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Icon As System.Drawing.Icon) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, MessageType)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = True
-        f.Icon = Icon
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, MessageType)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = True
+            f.Icon = Icon
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title.</summary>
@@ -372,11 +377,12 @@ Public Class Functions
     ''' <param name="Title">Title to display with the message</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, Title)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = False
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = False
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title.</summary>
@@ -385,11 +391,12 @@ Public Class Functions
     ''' <param name="MessageType">Icon to display with the message</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, Title, MessageType)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = False
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title, MessageType)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = False
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title, icon, and buttons.</summary>
@@ -399,11 +406,12 @@ Public Class Functions
     ''' <param name="Buttons">The buttons to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, Title, MessageType, Buttons)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = False
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title, MessageType, Buttons)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = False
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title, icon, buttons, and icon.</summary>
@@ -414,12 +422,13 @@ Public Class Functions
     ''' <param name="Icon">The icon to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Buttons As MessageForm.MessageButtons, ByVal Icon As System.Drawing.Icon) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, Title, MessageType, Buttons)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = True
-        f.Icon = Icon
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title, MessageType, Buttons)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = True
+            f.Icon = Icon
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title, icon, and icon.</summary>
@@ -429,12 +438,13 @@ Public Class Functions
     ''' <param name="Icon">The icon to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal MessageType As MessageForm.eMessageBoxType, ByVal Icon As System.Drawing.Icon) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, Title, MessageType)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = True
-        f.Icon = Icon
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title, MessageType)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = True
+            f.Icon = Icon
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title and icon.</summary>
@@ -443,12 +453,13 @@ Public Class Functions
     ''' <param name="Icon">The icon to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal Icon As System.Drawing.Icon) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, Title)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = True
-        f.Icon = Icon
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = True
+            f.Icon = Icon
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title and buttons.</summary>
@@ -459,11 +470,12 @@ Public Class Functions
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
         ' Without a MessageType the information type is used, matching the single-argument
         ' overload.
-        Dim f As New MessageBox(Message, Title, MessageForm.eMessageBoxType.MB_INFORMATION, Buttons)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = False
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title, MessageForm.eMessageBoxType.MB_INFORMATION, Buttons)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = False
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Display a message to the user with the specified title, buttons and icon.</summary>
@@ -473,12 +485,13 @@ Public Class Functions
     ''' <param name="Icon">The icon to be displayed on the form</param>
     ''' <returns>MessageResult</returns>
     Public Overloads Shared Function MessageBox(ByVal Message As String, ByVal Title As String, ByVal Buttons As MessageForm.MessageButtons, ByVal Icon As System.Drawing.Icon) As MessageForm.MessageResult
-        Dim f As New MessageBox(Message, Title, MessageForm.eMessageBoxType.MB_INFORMATION, Buttons)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowIcon = True
-        f.Icon = Icon
-        f.ShowDialog()
-        Return f.Result
+        Using f As New MessageBox(Message, Title, MessageForm.eMessageBoxType.MB_INFORMATION, Buttons)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowIcon = True
+            f.Icon = Icon
+            f.ShowDialog()
+            Return f.Result
+        End Using
     End Function
 
     ''' <summary>Displays an input box to the user with the specified text prompt.</summary>
@@ -486,15 +499,16 @@ Public Class Functions
     ''' <returns>User's response</returns>
     Public Overloads Shared Function InputBox(ByVal Message As String, ByVal Title As String) As String
         ' Asks the user for text and returns it only when the dialog closes with MR_OK.
-        Dim f As New InputBox(Message, Title)
-        f.StartPosition = FormStartPosition.CenterParent
-        f.ShowDialog()
+        Using f As New InputBox(Message, Title)
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ShowDialog()
 
-        ' Any result other than MR_OK falls through to the exception below, so no result ever
-        ' comes back as an empty string.
-        If f.Result = MessageForm.MessageResult.MR_OK Then
-            Return f.Value
-        End If
+            ' Any result other than MR_OK falls through to the exception below, so no result ever
+            ' comes back as an empty string.
+            If f.Result = MessageForm.MessageResult.MR_OK Then
+                Return f.Value
+            End If
+        End Using
         ' A cancel reaches the caller only as this exception, so callers must catch it to tell a
         ' cancel apart from an answer. An empty answer confirmed with OK is returned as normal.
         Throw New Exception("User cancelled")
