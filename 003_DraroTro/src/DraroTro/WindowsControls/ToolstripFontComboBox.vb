@@ -75,6 +75,8 @@ Public Class ToolstripFontComboBox
 		' get the name of the font you need to draw
 		' then create the right font to draw it priperly
 
+		If e.Index < 0 Then Return
+
 		Dim b As System.Drawing.Brush
 		b = New System.Drawing.SolidBrush(Me.ForeColor)
 
@@ -82,6 +84,7 @@ Public Class ToolstripFontComboBox
 		Dim f As Font = CType(drv("Font"), Font)
 
 		TextRenderer.DrawText(e.Graphics, f.Name, f, e.Bounds, Me.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix Or TextFormatFlags.EndEllipsis)
+		b.Dispose()
 
 	End Sub
 	Private Sub Combo_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo.DropDown
