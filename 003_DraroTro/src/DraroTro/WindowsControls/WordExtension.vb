@@ -4,7 +4,7 @@ Imports DraroTro.Library
 Namespace DraroTro.WindowsControls
 
     ''' <summary>
-    ''' Word is quit and released after a successful conversion.
+    ''' Word is quit and released after a conversion, also when opening or converting fails.
     ''' </summary>
     Public Class WordExtension
 
@@ -50,13 +50,14 @@ Namespace DraroTro.WindowsControls
 
             Dim fiDoc As New FileInfo(DocPath)
             ' Strips only the last extension, so "Report.v2.doc" gives "Report.v2". A name with no
-            ' dot throws, because LastIndexOf returns -1.
-            Dim fileName As String = fiDoc.Name.Substring(0, fiDoc.Name.LastIndexOf("."))
+            ' dot is kept whole.
+            Dim fileName As String = Path.GetFileNameWithoutExtension(fiDoc.Name)
             Dim doc
 
             Try
                 doc = Word.Documents.Open(DocPath)
             Catch ex As Exception
+                QuitWord()
                 Err.Raise(9945, , "Error opening Word Document. Details: " & ex.Message)
                 Return ""
             End Try
@@ -71,17 +72,26 @@ Namespace DraroTro.WindowsControls
                 doc.Close(False)
                 ConvertDocToHTML = File.ReadAllText(htmPath)
             Catch
+                Try
+                    doc.Close(False)
+                Catch
+                End Try
+                QuitWord()
                 Err.Raise(9956, , "Error converting Word Document to html file.")
                 Return ""
             End Try
 
+            QuitWord()
+        End Function
+
+        Private Sub QuitWord()
             Try
                 Word.DisplayAlerts = 0
                 Word.Quit()
                 Word = Nothing
             Catch
             End Try
-        End Function
+        End Sub
 
     End Class
 End Namespace
