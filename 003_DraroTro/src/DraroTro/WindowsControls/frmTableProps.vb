@@ -26,6 +26,10 @@ Friend Class frmTableProps
 
     Private ToolImages As New HtmlToolImages
 
+    <System.Runtime.InteropServices.DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     Sub New(ByVal HtmlEditor As HTMLEditor, ByVal Table As mshtml.IHTMLTable)
 
         ' This call is required by the Windows Form Designer.
@@ -38,7 +42,12 @@ Friend Class frmTableProps
         Me.Table = Table
 
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
-        Me.Icon = System.Drawing.Icon.FromHandle(Me.ToolImages.GetIcon(HtmlToolImages.eIconName.tableproperties).GetHicon())
+        Using bmp As System.Drawing.Bitmap = Me.ToolImages.GetIcon(HtmlToolImages.eIconName.tableproperties)
+            Dim hIcon As IntPtr = bmp.GetHicon()
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            ' user32 exists only on Windows; Mono's handle is not a native icon.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
+        End Using
     End Sub
 
     'Cancel button clicked; so just close the form without applying the changes
