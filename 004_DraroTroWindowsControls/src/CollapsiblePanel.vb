@@ -217,7 +217,7 @@ Public Class CollapsiblePanel
         Set(value As Boolean)
             _HeaderVisible = value
             If value Then
-                Padding = New Padding(0, GetTopRectangle.Height, 0, 0)
+                Padding = New Padding(1, GetTopRectangle.Height + 1, 1, 2)
             Else
                 Padding = New Padding(0)
             End If
@@ -598,9 +598,9 @@ Public Class CollapsiblePanel
         End If
     End Function
     Protected Function GetTitleRectangle() As Rectangle
-        ' When docked right and collapsible, the caption starts past the button. It is also pushed
+        ' When anchored right and collapsible, the caption starts past the button. It is also pushed
         ' down by the icon height.
-        If (Orientation = eOrientation.Vertical) And (Dock = DockStyle.Right) And (Collapsible) Then
+        If (Orientation = eOrientation.Vertical) And (Anchor = eAnchor.Right) And (Collapsible) Then
             Return New Rectangle(12 + GetArrowRectangle.Width, GetTextGap + IconRectangle.Height, GetTitleWidth, GetTextSize.Height)
         Else
             Return New Rectangle(6 + IconRectangle.Width, GetTextGap, GetTitleWidth, GetTextSize.Height)
