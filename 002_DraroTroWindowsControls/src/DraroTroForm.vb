@@ -1402,79 +1402,87 @@ Imports DraroTro.Library.Animation
     Public Function ShowError(ByVal Message As String) As MessageForm.MessageResult
         ' The title is the literal "Error"; the other helpers use the product name or the
         ' given title.
-        Dim msgForm As New MessageBox(Message, "Error", MessageForm.eMessageBoxType.Exclamation)
-        msgForm.StartPosition = FormStartPosition.CenterParent
-        msgForm.ShowIcon = False
-        msgForm.ShowDialog(Me)
-        Return msgForm.Result
+        Using msgForm As New MessageBox(Message, "Error", MessageForm.eMessageBoxType.Exclamation)
+            msgForm.StartPosition = FormStartPosition.CenterParent
+            msgForm.ShowIcon = False
+            msgForm.ShowDialog(Me)
+            Return msgForm.Result
+        End Using
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Function ShowInfo(ByVal Message As String) As MessageForm.MessageResult
-        Dim msgForm As New MessageBox(Message, AssemblyInfo.ProductName, MessageForm.eMessageBoxType.Information)
-        msgForm.StartPosition = FormStartPosition.CenterParent
-        msgForm.ShowIcon = False
-        msgForm.ShowDialog(Me)
-        Return msgForm.Result
+        Using msgForm As New MessageBox(Message, AssemblyInfo.ProductName, MessageForm.eMessageBoxType.Information)
+            msgForm.StartPosition = FormStartPosition.CenterParent
+            msgForm.ShowIcon = False
+            msgForm.ShowDialog(Me)
+            Return msgForm.Result
+        End Using
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Function ShowInfo(ByVal Message As String, ByVal Title As String) As MessageForm.MessageResult
-        Dim msgForm As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Information)
-        msgForm.StartPosition = FormStartPosition.CenterParent
-        msgForm.ShowIcon = False
-        msgForm.ShowDialog(Me)
-        Return msgForm.Result
+        Using msgForm As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Information)
+            msgForm.StartPosition = FormStartPosition.CenterParent
+            msgForm.ShowIcon = False
+            msgForm.ShowDialog(Me)
+            Return msgForm.Result
+        End Using
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Function ShowConfirm(ByVal Message As String) As MessageForm.MessageResult
-        Dim msgForm As New MessageBox(Message, AssemblyInfo.ProductName, MessageForm.eMessageBoxType.Question, MessageForm.MessageButtons.YesNo)
-        msgForm.StartPosition = FormStartPosition.CenterParent
-        msgForm.ShowIcon = False
-        msgForm.ShowDialog(Me)
-        Return msgForm.Result
+        Using msgForm As New MessageBox(Message, AssemblyInfo.ProductName, MessageForm.eMessageBoxType.Question, MessageForm.MessageButtons.YesNo)
+            msgForm.StartPosition = FormStartPosition.CenterParent
+            msgForm.ShowIcon = False
+            msgForm.ShowDialog(Me)
+            Return msgForm.Result
+        End Using
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Function ShowConfirm(ByVal Message As String, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
-        Dim msgForm As New MessageBox(Message, AssemblyInfo.ProductName, MessageForm.eMessageBoxType.Question, Buttons)
-        msgForm.StartPosition = FormStartPosition.CenterParent
-        msgForm.ShowIcon = False
-        msgForm.ShowDialog(Me)
-        Return msgForm.Result
+        Using msgForm As New MessageBox(Message, AssemblyInfo.ProductName, MessageForm.eMessageBoxType.Question, Buttons)
+            msgForm.StartPosition = FormStartPosition.CenterParent
+            msgForm.ShowIcon = False
+            msgForm.ShowDialog(Me)
+            Return msgForm.Result
+        End Using
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Function ShowConfirm(ByVal Message As String, ByVal Title As String) As MessageForm.MessageResult
-        Dim msgForm As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Question, MessageForm.MessageButtons.YesNo)
-        msgForm.StartPosition = FormStartPosition.CenterParent
-        msgForm.ShowIcon = False
-        msgForm.ShowDialog(Me)
-        Return msgForm.Result
+        Using msgForm As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Question, MessageForm.MessageButtons.YesNo)
+            msgForm.StartPosition = FormStartPosition.CenterParent
+            msgForm.ShowIcon = False
+            msgForm.ShowDialog(Me)
+            Return msgForm.Result
+        End Using
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Function ShowConfirm(ByVal Message As String, ByVal Title As String, ByVal Buttons As MessageForm.MessageButtons) As MessageForm.MessageResult
-        Dim msgForm As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Question, Buttons)
-        msgForm.StartPosition = FormStartPosition.CenterParent
-        msgForm.ShowIcon = False
-        msgForm.ShowDialog(Me)
-        Return msgForm.Result
+        Using msgForm As New MessageBox(Message, Title, MessageForm.eMessageBoxType.Question, Buttons)
+            msgForm.StartPosition = FormStartPosition.CenterParent
+            msgForm.ShowIcon = False
+            msgForm.ShowDialog(Me)
+            Return msgForm.Result
+        End Using
     End Function
 
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Function InputBox(ByVal Message As String, ByVal Title As String) As String
-        Dim input As New InputBox(Message, Title)
-        input.StartPosition = FormStartPosition.CenterParent
-        input.ShowDialog(Me)
-        ' Any result other than OK throws, so callers must catch the exception to detect a
-        ' cancel.
-        If input.Result = MessageForm.MessageResult.OK Then
-            Return input.Value
-        Else
-            Throw New Exception("User cancelled")
-        End If
+        Using input As New InputBox(Message, Title)
+            input.StartPosition = FormStartPosition.CenterParent
+            input.ShowDialog(Me)
+            ' Any result other than OK throws, so callers must catch the exception to detect a
+            ' cancel.
+            If input.Result = MessageForm.MessageResult.OK Then
+                Return input.Value
+            Else
+                Throw New Exception("User cancelled")
+            End If
+        End Using
     End Function
 
 #End Region
