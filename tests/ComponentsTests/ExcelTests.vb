@@ -29,13 +29,16 @@ Public Class ExcelTests
         orders.Columns.Add("Order")
         orders.Rows.Add("A-7")
         Dim workbookPath As String = Path.Combine(Path.GetTempPath(), "ComponentsTests-export.xls")
+        Dim exporter As New Excel
 
-        Call New Excel().ExportDatasetToExcel(data, workbookPath)
+        exporter.ExportDatasetToExcel(data, workbookPath)
 
         Dim sheets = ReadSheets(workbookPath)
         Assert.Equal({"Customers", "Orders", "Sheet1"}, sheets.Select(Function(s) s.Name))
         Assert.Equal({"Id|Name", "1|Acme", "2|Globex"}, sheets(0).Rows)
         Assert.Equal({"Order", "A-7"}, sheets(1).Rows)
+        ' With the workbook saved and closed, Excel is quit.
+        Assert.Null(exporter.Application)
     End Sub
 
     <Fact>

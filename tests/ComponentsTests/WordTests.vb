@@ -10,6 +10,11 @@ Public Class WordTests
 
             Assert.Contains("<p>Dear Sam,</p>", html)
             Assert.Contains("<p>Fish &amp; chips at five.</p>", html)
+
+            ' A name with no extension is kept whole.
+            Dim notePath As String = Path.Combine(Path.GetTempPath(), "ComponentsTests-note")
+            File.WriteAllLines(notePath, {"Note"})
+            Assert.Contains("<p>Note</p>", Word.ConvertDocumentToHtml(notePath))
         End Using
     End Sub
 

@@ -37,6 +37,14 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub GridInALayoutItemHasNoEditorToValidate()
+        Dim item As New LayoutItem With {.Text = "People"}
+        item.Controls.Add(NewGrid())
+        Assert.Null(item.Editor)
+        item.ForceValidate()
+    End Sub
+
+    <Fact>
     Public Sub SetDataSource_Again_RaisesSelectionChangedOncePerChange()
         Dim grid = NewGrid()
         ' In EditMode a cell is being edited when the data source changes.

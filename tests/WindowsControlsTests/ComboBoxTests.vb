@@ -105,6 +105,24 @@ Public Class ComboBoxTests
     End Sub
 
     <Fact>
+    Public Sub TypedTextFindsItsValuePastRowsWithNoName()
+        Dim table As New DataTable
+        table.Columns.Add("Id", GetType(Integer))
+        table.Columns.Add("Name")
+        table.Rows.Add(1, DBNull.Value)
+        table.Rows.Add(2, "Ann")
+        Dim combo = NewCombo(table, "Name", "Id")
+        Dim other As New TextField With {.Location = New Point(10, 100)}
+        Using form = Host(combo, other)
+            combo.Focus()
+            combo.UnderlyingTextBox.Text = "Ann"
+            other.Focus()
+            Pump()
+            Assert.Equal(2, combo.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub KeysAndMouseOpenTheListAndPickAnItem()
         Dim combo = NewCombo(People(), "Name", "Id")
         Using form = Host(combo)

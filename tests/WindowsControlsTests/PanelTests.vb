@@ -40,6 +40,15 @@ Public Class PanelTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub TitleBarOffThenOnGivesBackTheHeaderPadding()
+        Dim panel As New CollapsiblePanel With {.Text = "Panel"}
+        Dim headerPadding As Padding = panel.Padding
+        panel.ShowTitleBar = False
+        panel.ShowTitleBar = True
+        Assert.Equal(headerPadding, panel.Padding)
+    End Sub
+
     ''' <summary>No licence is installed here and the activation service refuses: the check reports that, and the panel works on.</summary>
     <Fact>
     Public Sub LicenceCheckRunsWhenTheFormIsShownAndRefusesWithoutStoppingThePanel()

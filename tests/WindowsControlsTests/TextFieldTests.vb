@@ -121,6 +121,8 @@ Public Class TextFieldTests
             field.Location = New Point(50, 80)
             Assert.Equal(New Point(49, 80 - caption.Height - 2), caption.Location)
             Assert.NotEqual(ChrW(0), field.UnderlyingTextBox.PasswordChar)
+            field.IsPassword = False
+            Assert.NotEqual("Marlett", field.UnderlyingTextBox.Font.OriginalFontName)
         End Using
     End Sub
 
