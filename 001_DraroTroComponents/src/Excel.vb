@@ -55,13 +55,13 @@ Public Class Excel
 			' The object is late bound, so every Excel member used in this class is resolved at
 			' run time.
 			Application = CreateObject("Excel.Application")
-		Catch ex2 As Exception
+		Catch ex As Exception
 			' Only the original message is carried over, not the original exception.
-			Throw New Exception("Error creating Excel application. Details: " & ex2.Message)
+			Throw New Exception("Error creating Excel application. Details: " & ex.Message)
 		End Try
 	End Sub
 
-	Private Sub DestoryExcelApplication()
+	Private Sub DestroyExcelApplication()
 		If (Application IsNot Nothing) Then
 			Application = Nothing
 		End If
@@ -251,7 +251,7 @@ Public Class Excel
 			wbXL.Close(True, Type.Missing, Type.Missing)
 			If Application.Workbooks.Count = 0 Then
 				Application.Quit()
-				DestoryExcelApplication()
+				DestroyExcelApplication()
 			End If
 
 			'---------------------------------------------------------------

@@ -20,15 +20,15 @@ Friend Class Style
     End Sub
 
     Public Overrides Function Invoke(ByVal msg As IMessage) As IMessage
-        Dim call1 As IMethodCallMessage = CType(msg, IMethodCallMessage)
-        Dim name As String = call1.MethodName.Substring(4)
+        Dim methodCall As IMethodCallMessage = CType(msg, IMethodCallMessage)
+        Dim name As String = methodCall.MethodName.Substring(4)
         Dim result As Object = Nothing
-        If call1.MethodName.StartsWith("set_") Then
-            Write(name, call1.Args(0))
+        If methodCall.MethodName.StartsWith("set_") Then
+            Write(name, methodCall.Args(0))
         Else
             result = Read(name)
         End If
-        Return New ReturnMessage(result, Nothing, 0, call1.LogicalCallContext, call1)
+        Return New ReturnMessage(result, Nothing, 0, methodCall.LogicalCallContext, methodCall)
     End Function
 
     Private Function Read(ByVal name As String) As Object
