@@ -77,14 +77,10 @@ Public Class ToolstripFontComboBox
 
 		If e.Index < 0 Then Return
 
-		Dim b As System.Drawing.Brush
-		b = New System.Drawing.SolidBrush(Me.ForeColor)
-
 		Dim drv As DataRowView = CType(Combo.Items(e.Index), DataRowView)
 		Dim f As Font = CType(drv("Font"), Font)
 
 		TextRenderer.DrawText(e.Graphics, f.Name, f, e.Bounds, Me.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix Or TextFormatFlags.EndEllipsis)
-		b.Dispose()
 
 	End Sub
 	Private Sub Combo_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo.DropDown
