@@ -38,15 +38,15 @@ Public Class InputBox
         ' A separate InputBox is created and shown, so the instance this is called on stays
         ' hidden.
         Using InputBoxForm As New InputBox(Message, Title)
-        InputBoxForm.StartPosition = FormStartPosition.CenterParent
-        InputBoxForm.ShowDialog()
-        If InputBoxForm.Result = MessageResult.OK Then
-            Return InputBoxForm.Value
-        Else
-            ' Any result other than OK, including closing with Escape, throws. Callers must catch
-            ' this to detect a cancel.
-            Throw New Exception("User cancelled")
-        End If
+            InputBoxForm.StartPosition = FormStartPosition.CenterParent
+            InputBoxForm.ShowDialog()
+            If InputBoxForm.Result = MessageResult.OK Then
+                Return InputBoxForm.Value
+            Else
+                ' Any result other than OK, including closing with Escape, throws. Callers must
+                ' catch this to detect a cancel.
+                Throw New Exception("User cancelled")
+            End If
         End Using
     End Function
 
