@@ -33,6 +33,17 @@ Public Class GridTests
             Assert.Equal("Simon", painted("First Name" & row))
             ' The Image column is drawn as an image, not as the text of the Bitmap.
             Assert.False(painted.ContainsKey("Image" & row))
+
+            ' The colour a handler gives is the colour the text is drawn in, and a check box
+            ' bound to a null field is drawn unchecked.
+            AddHandler grid.CellTextBeforePaint, Sub(s, e) e.Color = Color.Red
+            data.Rows(0)("Registered") = DBNull.Value
+            Dim cell = grid.GetCellDisplayRectangle(grid.Columns("First Name").Index, row, False)
+            Using shot As New Bitmap(grid.Width, grid.Height)
+                grid.DrawToBitmap(shot, New Rectangle(Point.Empty, grid.Size))
+                Assert.Contains(Enumerable.Range(cell.X, cell.Width).SelectMany(Function(x) Enumerable.Range(cell.Y, cell.Height).Select(Function(y) shot.GetPixel(x, y))),
+                                Function(c) c.R > 200 AndAlso c.G < 100 AndAlso c.B < 100)
+            End Using
         End Using
     End Sub
 
@@ -89,7 +100,9 @@ Public Class GridTests
             Assert.Equal(20, grid.Rows.GetRowCount(DataGridViewElementStates.Visible))
             Assert.Equal(grid.RowTemplate.Height * 2, london(0).Height)
 
-            ' A click on the group's glyph, in the caption band of the first column, collapses it.
+            ' A click on the group's glyph, in the caption band of the first column, collapses it,
+            ' also when the user has moved that column away from the left edge.
+            grid.Columns(0).DisplayIndex = 2
             Raise(grid, "OnCellMouseUp", New DataGridViewCellMouseEventArgs(0, london(0).Index, 10, 10, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
             Assert.Equal(20 - 4, grid.Rows.GetRowCount(DataGridViewElementStates.Visible))
         End Using
@@ -197,6 +210,9 @@ Public Class GridTests
             Dim box = cell.GetContentBounds(1)
             Raise(grid, "OnCellMouseUp", New DataGridViewCellMouseEventArgs(cell.ColumnIndex, 1, box.X + 2, box.Y + 2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
             Assert.Equal(Not before, CBool(CType(grid.Rows(1).DataBoundItem, DataRowView)("Registered")))
+            CType(grid.Rows(1).DataBoundItem, DataRowView)("Registered") = DBNull.Value
+            Raise(grid, "OnCellMouseUp", New DataGridViewCellMouseEventArgs(cell.ColumnIndex, 1, box.X + 2, box.Y + 2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            Assert.True(CBool(CType(grid.Rows(1).DataBoundItem, DataRowView)("Registered")))
         End Using
     End Sub
 

@@ -70,8 +70,8 @@ Namespace DraroTro.WindowsControls
                             System.Diagnostics.Process.Start(String.Format("mailto:{0}", link))
                         Else
                             Dim lowerlink As String = link.ToLower
-                            If Not (lowerlink.StartsWith("http://") OrElse lowerlink.StartsWith("https://")) Then lowerlink = String.Format("http://{0}", lowerlink)
-                            System.Diagnostics.Process.Start(lowerlink)
+                            If Not (lowerlink.StartsWith("http://") OrElse lowerlink.StartsWith("https://")) Then link = String.Format("http://{0}", link)
+                            System.Diagnostics.Process.Start(link)
                         End If
                     End If
             End Select
@@ -247,10 +247,10 @@ Namespace DraroTro.WindowsControls
                         paintRect = e.CellBounds
                     End If
                     ' Check boxes are drawn centred with CheckBoxRenderer. The base check box cell
-                    ' is never painted.
+                    ' is never painted. A null field is drawn unchecked.
                     If Columns(e.ColumnIndex).CellType Is GetType(DataGridViewCheckBoxCell) Then
 
-                        Dim value As Boolean = CBool(rowObj.Cells(e.ColumnIndex).Value)
+                        Dim value As Boolean = Not IsDBNull(rowObj.Cells(e.ColumnIndex).Value) AndAlso CBool(rowObj.Cells(e.ColumnIndex).Value)
                         Dim glyphSize As Size = CheckBoxRenderer.GetGlyphSize(e.Graphics, Windows.Forms.VisualStyles.CheckBoxState.CheckedNormal)
                         Dim textRect As New Rectangle(paintRect.X + (paintRect.Width - glyphSize.Width) / 2, paintRect.Y + (paintRect.Height - glyphSize.Height) / 2, glyphSize.Width, glyphSize.Height)
 
@@ -451,7 +451,7 @@ Namespace DraroTro.WindowsControls
                                             End If
                                         End If
                                         Dim textBounds As New Rectangle(paintRect.X + 2, paintRect.Y, paintRect.Width - 3, paintRect.Height)
-                                        TextRenderer.DrawText(e.Graphics, newValue, textFont, textBounds, ForeColor, TextFormatFlags.NoPrefix Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter)
+                                        TextRenderer.DrawText(e.Graphics, newValue, textFont, textBounds, textColor, TextFormatFlags.NoPrefix Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter)
                                     End If
                                 End If
                             End If
@@ -557,11 +557,10 @@ Namespace DraroTro.WindowsControls
                 If row.Tag IsNot Nothing Then
                     Dim groupName As String = row.Tag.ToString
                     Dim cell As DataGridViewCell = row.Cells(GetFirstVisibleCellIndex)
-                    Dim cellRect As Rectangle = GetCellDisplayRectangle(GetFirstVisibleCellIndex, e.RowIndex, False)
                     Dim glyphImage As Image = My.Resources.expandedNode
-                    ' Mirrors the glyph placement in CellPainting: 4 px in from the left and
+                    ' Mirrors the glyph placement in CellPainting: 4 px in from the cell's left and
                     ' centred in the top RowTemplate.Height.
-                    Dim grRect As New Rectangle(cellRect.X + 4, (RowTemplate.Height - glyphImage.Height) / 2, glyphImage.Width, glyphImage.Height)
+                    Dim grRect As New Rectangle(4, (RowTemplate.Height - glyphImage.Height) / 2, glyphImage.Width, glyphImage.Height)
                     If grRect.Contains(e.Location) Then
                         If IsGroupCollapsed(groupName) Then
                             ExpandGroup(groupName)
@@ -579,7 +578,8 @@ Namespace DraroTro.WindowsControls
                     Dim cell As DataGridViewCell = Rows(e.RowIndex).Cells(e.ColumnIndex)
                     Dim clickedRectangle As Rectangle = cell.GetContentBounds(e.RowIndex)
                     If clickedRectangle.Contains(e.Location) Then
-                        cell.Value = Not CBool(cell.Value)
+                        ' A null field counts as unchecked, so a click checks it.
+                        cell.Value = IsDBNull(cell.Value) OrElse Not CBool(cell.Value)
                         InvalidateRow(e.RowIndex)
                     End If
                 End If
