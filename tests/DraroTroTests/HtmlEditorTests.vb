@@ -176,6 +176,8 @@ Public Class HtmlEditorTests
             Load(editor, "<p>Hi</p>")
             OnDialog("frmStyles", Sub(dialog)
                                       Dim grid As Windows.Forms.DataGridView = Find(Of Windows.Forms.DataGridView)(dialog, "dgProps")
+                                      ' The user sorts the rows first.
+                                      grid.Sort(grid.Columns("Label"), System.ComponentModel.ListSortDirection.Descending)
                                       Dim color As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("Style").Value) = "color")
                                       grid.CurrentCell = color.Cells("Value")
                                       If grid.EditingControl IsNot Nothing Then grid.EditingControl.Text = "red"

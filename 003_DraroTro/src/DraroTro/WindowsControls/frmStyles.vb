@@ -262,9 +262,10 @@ Friend Class frmStyles
     End Sub
 
     Private Sub GridView_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles GridView.CellValidating
-        ' This fires whenever a cell loses focus, even if it is unchanged. It assumes the grid's
-        ' current row index is the row's position in ElementStyles.
-        SetElementStyle(Me.dgProps.CurrentRow.Index, e.FormattedValue)
+        ' This fires whenever a cell loses focus, even if it is unchanged. Only the Value column
+        ' is applied, to the ElementStyles row that the grid row shows, also once it is sorted.
+        If Me.dgProps.Columns(e.ColumnIndex).Name <> "Value" Then Exit Sub
+        SetElementStyle(ElementStyles.Rows.IndexOf(CType(Me.dgProps.Rows(e.RowIndex).DataBoundItem, DataRowView).Row), e.FormattedValue)
     End Sub
 
     ''' <summary>
