@@ -53,9 +53,12 @@ Public Class ListTests
         Dim shown = NewList(List.eListType.Normal)
         Using form = Host(shown)
             shown.DataSource = DraroTro.WindowsControls.My.Functions.GetSampleData()
+            ' Scrolled down first: the one match is the list's top row.
+            shown.TopIndex = 5
             shown.Filter("w")
             Assert.Equal({"Wendy"}, shown.VisibleItems.Select(Function(i) i.Text))
             Assert.Equal("Wendy", shown.SelectedItem.Text)
+            Assert.Equal(0, shown.TopIndex)
 
             shown.Filter("S")
             shown.SelectItemByHighlightIndex(1)
@@ -96,6 +99,49 @@ Public Class ListTests
             Assert.Equal("a", shown.SelectedItem.Text)
             shown.SelectedIndex += 1
             Assert.Equal("b", shown.SelectedItem.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CheckedList_AddedItemsRaiseOneCheckEachAndGridColumnsAreItsValue()
+        Dim added = NewList(List.eListType.CheckedList)
+        Dim columns = NewList(List.eListType.CheckedList)
+        columns.Left = 250
+        Dim grid As New Windows.Forms.DataGridView
+        grid.Columns.Add("City", "Town")
+        grid.Columns.Add("Name", "Name")
+        Dim raised As Integer
+        AddHandler added.ItemCheckedChanged, Sub(s, e) raised += 1
+        Using form = Host(added, columns)
+            added.AddItem("a", 1)
+            added.AddItem("b", 2)
+            added.AddItem("c", 3)
+            added.SelectItemByHighlightIndex(0)
+            Assert.Equal(1, raised)
+
+            columns.DataSource = grid.Columns
+            columns.SelectItemByHighlightIndex(1)
+            Dim value As List(Of Object) = columns.Value
+            Assert.Same(grid.Columns("Name"), value.Single)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoFit_KeepsToMaxHeightWithDescriptionsInside()
+        Dim shown = NewList(List.eListType.Normal)
+        shown.ForeColor = Color.Red
+        shown.AutoFit = True
+        ' 90 px holds four 22 px rows but not their 6 px of padding.
+        shown.MaxHeight = 90
+        shown.DescriptionMember = "City"
+        Using form = Host(shown)
+            shown.DataSource = DraroTro.WindowsControls.My.Functions.GetSampleData()
+            Assert.InRange(shown.Height, 1, 90)
+            ' The grey description is drawn beside the text, inside the list.
+            Using shot As New Bitmap(shown.Width, shown.Height)
+                shown.DrawToBitmap(shot, New Rectangle(Point.Empty, shown.Size))
+                Assert.Contains(Enumerable.Range(2, shown.Width - 4).Select(Function(x) shot.GetPixel(x, 14)), Function(c) c.R = c.G AndAlso c.G = c.B AndAlso c.R < 200)
+            End Using
         End Using
     End Sub
 

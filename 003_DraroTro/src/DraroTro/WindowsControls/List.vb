@@ -792,8 +792,8 @@ Public Class List
         ScrollBar.Visible = NeedsScrollBar
         If AutoFit Then
             If MaxHeight > 0 AndAlso TotalHeight > MaxHeight Then
-                ' Set the List height so the items fit evenly inside the lists
-                VisibleListItems = Int(MaxHeight / ItemHeight)
+                ' Set the List height so the items and their padding fit evenly inside the lists
+                VisibleListItems = Int((MaxHeight - GetItemVerticalPadding() * 2) / ItemHeight)
                 TotalHeight = CalculateHeightFromItems(VisibleListItems)
             End If
             Me.Height = TotalHeight
@@ -813,6 +813,8 @@ Public Class List
     Private Sub CaptureEvents()
         ' Capture checked events from the items
         For Each Item As ListItem In Items
+            ' An item that already has the handler is not given it twice.
+            RemoveHandler Item.ItemCheckedChanged, AddressOf Item_CheckedChanged
             AddHandler Item.ItemCheckedChanged, AddressOf Item_CheckedChanged
         Next
     End Sub
@@ -1087,11 +1089,14 @@ Public Class List
     ''' Example with 30 items and 10 rows: ScrollableItemCount = 19. LChange = 19 / 4 = 4.75, which
     ''' becomes 5 on integer assignment, so Maximum = 24. The highest value the scroll bar reaches
     ''' is Maximum - LargeChange + 1 = 20, which shows items 20 to 29. When every item fits, the
-    ''' method exits and leaves TopIndex and the bar as they were.
+    ''' method only moves TopIndex back to the top and leaves the bar as it was.
     ''' </summary>
     Private Sub ConfigureScrollBar()
         Dim ScrollableItemCount As Integer = VisibleItems.Count - VisibleListItems - 1
-        If ScrollableItemCount < 0 Then Exit Sub
+        If ScrollableItemCount < 0 Then
+            TopIndex = 0
+            Exit Sub
+        End If
         Dim LChange As Integer = ScrollableItemCount / 4
         If LChange > ScrollableItemCount Then LChange = ScrollableItemCount
         If LChange < 1 Then LChange = 1
@@ -1421,7 +1426,8 @@ Public Class List
                 X = ItemPadding
         End Select
 
-        Return New Rectangle(X, Y - 1, Me.Width - X, ItemHeight)
+        ' The text is as wide as it measures, up to the right edge, so a description can follow it.
+        Return New Rectangle(X, Y - 1, Math.Min(CInt(GetTextSize(Text).Width), Me.Width - X), ItemHeight)
     End Function
 
     Private Function GetItemDescriptionRectangle(ByVal Index As Integer, ByVal Description As String, ByVal TextRect As System.Drawing.RectangleF) As Rectangle
@@ -1489,7 +1495,7 @@ Public Class List
             ElseIf GetType(IList).IsAssignableFrom(DataSource.GetType) Then
                 Dim iListItems As List(Of Object) = New List(Of Object)
                 For Each Index As Integer In IndicesList
-                    iListItems.Add(DataList.Item(Index))
+                    iListItems.Add(GetDataboundItem(Index))
                 Next
 
                 Return iListItems
