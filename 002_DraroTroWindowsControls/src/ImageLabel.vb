@@ -303,8 +303,10 @@ Public Class ImageLabel
             If Enabled Then
                 e.Graphics.DrawImage(Image, GetImageRectangle)
             Else
-                ' When disabled, the image is drawn as a grayscale copy.
-                e.Graphics.DrawImage(ImageProcessor.ConvertToGrayscale(Image), GetImageRectangle)
+                ' When disabled, the image is drawn as a grayscale copy, released once drawn.
+                Using grayscaleImage As Image = ImageProcessor.ConvertToGrayscale(Image)
+                    e.Graphics.DrawImage(grayscaleImage, GetImageRectangle)
+                End Using
             End If
         End If
 

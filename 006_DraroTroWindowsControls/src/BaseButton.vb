@@ -181,9 +181,9 @@ Imports DraroTro.Library
                     e.Graphics.DrawImage(fittedSelectedButtonImage, ClientRectangle)
 
                 Case eButtonState.Hover
-                    If HoverOpacity > 0 Then
-                        e.Graphics.DrawImage(fittedButtonImage, ClientRectangle)
-                    End If
+                    ' The normal image is always drawn first, so the background also shows at
+                    ' opacity 0, as when a fast click stops the fade-in.
+                    e.Graphics.DrawImage(fittedButtonImage, ClientRectangle)
 
                     ' The hover image is blended over the normal one at the current opacity while
                     ' fading in.
@@ -203,8 +203,9 @@ Imports DraroTro.Library
             If Enabled Then
                 e.Graphics.DrawImage(Image, GetImageRectangle)
             Else
-                Dim grayscaleImage As Image = ImageProcessor.ConvertToGrayscale(Image)
-                MyGraphics.DrawImage(e.Graphics, grayscaleImage, GetImageRectangle, , 0.5)
+                Using grayscaleImage As Image = ImageProcessor.ConvertToGrayscale(Image)
+                    MyGraphics.DrawImage(e.Graphics, grayscaleImage, GetImageRectangle, , 0.5)
+                End Using
             End If
         End If
 
