@@ -304,10 +304,11 @@ Public MustInherit Class BaseCalendarControl
 
     Protected Sub SetSelectedDate()
         Dim DateBefore As Date = _SelectedDate
-        ' DateSerial rolls an out-of-range day forward, so ActiveMonth 2 with ActiveDay 31 in 2023
-        ' gives 3 March 2023. The field is written directly so the SelectedDate setter and its
-        ' reload are skipped, and the event is raised even when the date is unchanged.
-        _SelectedDate = DateSerial(ActiveYear, ActiveMonth, ActiveDay)
+        ' A day past the end of the month takes the month's last day, so ActiveMonth 2 with
+        ' ActiveDay 31 in 2023 gives 28 February 2023. The field is written directly so the
+        ' SelectedDate setter and its reload are skipped, and the event is raised even when the
+        ' date is unchanged.
+        _SelectedDate = DateSerial(ActiveYear, ActiveMonth, Math.Min(ActiveDay, Date.DaysInMonth(ActiveYear, ActiveMonth)))
         Dim EventArgs As New CalendarDateEventArgs(DateBefore, _SelectedDate)
         RaiseEvent SelectedDateChanged(Me, EventArgs)
     End Sub

@@ -1116,10 +1116,10 @@ Imports DraroTro.Library.Animation
     <System.Runtime.InteropServices.ComVisibleAttribute(True)>
     Public Sub EnableControls(Optional ByVal bEnable As Boolean = True)
         ' Only controls that are enabled at this call are recorded, so controls that were
-        ' already disabled stay disabled after re-enabling. A second disabling call replaces
-        ' the list.
+        ' already disabled stay disabled after re-enabling. A second disabling call adds to
+        ' the list, and re-enabling empties it.
         If Not bEnable Then
-            disabledControls = New Collection
+            If disabledControls Is Nothing Then disabledControls = New Collection
             For Each o As Control In Me.Controls
                 ' Only the footer is descended into, and only one level down, so footerButtons
                 ' is disabled as a whole rather than button by button.
@@ -1152,6 +1152,7 @@ Imports DraroTro.Library.Animation
 
                     End Try
                 Next
+                disabledControls = Nothing
             End If
         End If
     End Sub

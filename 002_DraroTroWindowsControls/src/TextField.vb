@@ -600,8 +600,9 @@ Imports System.Runtime.InteropServices
         Select Case FieldType
             Case eFieldType.Date
                 Try
-                    ' While editing, Date fields show the culture's short date pattern.
-                    TextBox.Text = Format([Date], LocalDateFormat())
+                    ' While editing, Date fields show the culture's short date pattern. Text that
+                    ' is no date, such as an empty field, stays as it is.
+                    If IsDate(Text) Then TextBox.Text = Format([Date], LocalDateFormat())
                 Catch ex As Exception
                 End Try
             Case eFieldType.Number, eFieldType.Currency, eFieldType.Percentage
@@ -841,7 +842,9 @@ Imports System.Runtime.InteropServices
                 End If
             Case eFieldType.Date
                 Try
-                    If NumberFormat <> "" Then
+                    ' Text that is no date, such as an empty field, stays as it is.
+                    If Not IsDate(Text) Then
+                    ElseIf NumberFormat <> "" Then
                         TextBox.Text = Format([Date], NumberFormat)
                     Else
                         TextBox.Text = Format([Date], LocalDateFormat)

@@ -53,6 +53,12 @@ Public Class CalendarTests
         Dim picked As New List(Of Date)
         AddHandler picker.DateSelected, Sub(sender, e) picked.Add(e.NewDate)
         Using form = Host(picker)
+            ' From the 31st, the next month keeps to its own last day.
+            picker.SelectedDate = New Date(2024, 1, 31)
+            Click(picker, Header(picker, "GetNavRightRectangle"))
+            Assert.Equal(New Date(2024, 2, 29), picker.SelectedDate)
+            Assert.Equal(2, picker.ActiveMonth)
+
             picker.SelectedDate = New Date(2024, 1, 10)
             Press(picker, Windows.Forms.Keys.Right)
             Press(picker, Windows.Forms.Keys.Down)

@@ -105,6 +105,8 @@ Public Class FormTests
             form.EnableControls(False)
             Assert.False(field.Enabled)
             Assert.All(DialogTests.FooterButtons(form), Sub(b) Assert.False(b.Enabled))
+            ' A nested busy step disables again before the first one ends.
+            form.EnableControls(False)
             form.EnableControls(True)
             Assert.True(field.Enabled)
             Assert.False(locked.Enabled)

@@ -97,6 +97,22 @@ Public Class TextFieldTests
     End Sub
 
     <Fact>
+    Public Sub EmptyDateFieldStaysEmptyWhenClearedAndEntered()
+        Dim field As New TextField With {.FieldType = TextField.eFieldType.Date, .Location = New Point(10, 40)}
+        Dim other As New TextField With {.Location = New Point(10, 100)}
+        Using form = Host(field, other)
+            other.Focus()
+            Pump()
+            field.Value = New Date(2024, 3, 5)
+            field.Value = Nothing
+            Assert.Equal("", field.Text)
+            field.Focus()
+            Pump()
+            Assert.Equal("", field.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CaseAndMaxLengthApplyAsTheTextChanges()
         Dim field As New TextField With {.Case = TextField.eCase.Proper, .MaxLength = 8}
         Using form = Host(field)
