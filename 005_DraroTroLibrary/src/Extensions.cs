@@ -123,7 +123,12 @@ namespace DraroTro.Library
 
                     Type targetType = prop.GetPropertyType();
 
-                    if (targetType.BaseType == typeof(Enum))
+                    // A database null leaves a value type empty: null, or the type's default.
+                    if (value is DBNull && targetType.IsValueType)
+                    {
+                        convertedValue = null;
+                    }
+                    else if (targetType.BaseType == typeof(Enum))
                     {
                         convertedValue = Enum.Parse(targetType, value.ToString());
                     }

@@ -753,20 +753,21 @@ namespace DraroTro.Library
         }
 
         ///<summary>
-        /// Rounds a number up to the nearest 2 decimal places from the number
-        /// of decimal places as specified in the method.
+        /// Rounds a number up to the number of decimal places given, so 2.341
+        /// to 2 places gives 2.35.
         ///</summary>
         [ComVisible(true)]
-        public static int RoundUp(double value, int decimalPlaces)
+        public static double RoundUp(double value, int decimalPlaces)
         {
             double f = Math.Floor(value);
             if (Convert.ToDouble(Convert.ToInt32(f)) == value)
                 return Convert.ToInt32(value);
 
-            double factor = Math.Pow(10, decimalPlaces);
-            double val = (value * factor) + .5;
+            // Decimal keeps 1.1 * 100 at 110, where a double gives 110.00000000000001.
+            decimal factor = (decimal)Math.Pow(10, decimalPlaces);
+            decimal val = Math.Ceiling((decimal)value * factor);
 
-            return Convert.ToInt32(val / factor);
+            return (double)(val / factor);
         }
 
         ///<summary>

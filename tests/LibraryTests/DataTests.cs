@@ -40,6 +40,12 @@ public class DataTests
         Assert.Equal("Ann", back.FirstName);
         Assert.Equal(new DateTime(1990, 5, 1), back.Born);
 
+        // A null field gives an empty value, also when errors are not ignored.
+        table.Rows.Add("Bob", DBNull.Value, DBNull.Value);
+        Person blank = table.ToList<Person>(false, false)[1];
+        Assert.Equal(0, blank.Age);
+        Assert.Null(blank.Born);
+
         List<ColumnInfo> infos = table.GetColumnInfos();
         Assert.Contains(infos, c => c.ColumnName == "Age" && c.Label == "Age" && c.DataType == typeof(int));
         Assert.Contains(Globals.GetColumnInfos(back), c => c.ColumnName == "Born" && c.DataType == typeof(DateTime));

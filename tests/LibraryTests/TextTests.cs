@@ -27,6 +27,13 @@ public class TextTests
     }
 
     [Fact]
+    public void RoundUpKeepsItsDecimalPlaces()
+    {
+        Assert.Equal(2.35, SharedFunctions.RoundUp(2.341, 2));
+        Assert.Equal(1.1, SharedFunctions.RoundUp(1.1, 2));
+    }
+
+    [Fact]
     public void EmailAddressesNeedOneAtAndADomainEnding()
     {
         Assert.True(SharedFunctions.IsValidEmail("ann.smith@example.com"));
