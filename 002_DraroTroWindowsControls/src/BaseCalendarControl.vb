@@ -308,7 +308,7 @@ Public MustInherit Class BaseCalendarControl
         ' ActiveDay 31 in 2023 gives 28 February 2023. The field is written directly so the
         ' SelectedDate setter and its reload are skipped, and the event is raised even when the
         ' date is unchanged.
-        _SelectedDate = DateSerial(ActiveYear, ActiveMonth, Math.Min(ActiveDay, Date.DaysInMonth(ActiveYear, ActiveMonth)))
+        _SelectedDate = GetActiveDateSerial()
         Dim EventArgs As New CalendarDateEventArgs(DateBefore, _SelectedDate)
         RaiseEvent SelectedDateChanged(Me, EventArgs)
     End Sub
@@ -559,7 +559,7 @@ Public MustInherit Class BaseCalendarControl
     End Function
 
     Protected Function GetActiveDateSerial() As Date
-        Return DateSerial(ActiveYear, ActiveMonth, ActiveDay)
+        Return DateSerial(ActiveYear, ActiveMonth, Math.Min(ActiveDay, Date.DaysInMonth(ActiveYear, ActiveMonth)))
     End Function
 #End Region
 

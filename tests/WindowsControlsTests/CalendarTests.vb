@@ -58,6 +58,7 @@ Public Class CalendarTests
             Click(picker, Header(picker, "GetNavRightRectangle"))
             Assert.Equal(New Date(2024, 2, 29), picker.SelectedDate)
             Assert.Equal(2, picker.ActiveMonth)
+            Assert.Equal(New Date(2024, 2, 1).ToString("MMMM"), GetType(DatePicker).GetMethod("GetMonthText", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(picker, Nothing))
 
             picker.SelectedDate = New Date(2024, 1, 10)
             Press(picker, Windows.Forms.Keys.Right)
