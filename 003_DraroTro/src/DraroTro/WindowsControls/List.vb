@@ -1427,7 +1427,7 @@ Public Class List
         End Select
 
         ' The text is as wide as it measures, up to the right edge, so a description can follow it.
-        Return New Rectangle(X, Y - 1, Math.Min(CInt(GetTextSize(Text).Width), Me.Width - X), ItemHeight)
+        Return New Rectangle(X, Y - 1, Math.Min(TextRenderer.MeasureText(Text, Me.Font, New Size(Integer.MaxValue, Integer.MaxValue), Windows.Forms.TextFormatFlags.NoPrefix).Width, Me.Width - X), ItemHeight)
     End Function
 
     Private Function GetItemDescriptionRectangle(ByVal Index As Integer, ByVal Description As String, ByVal TextRect As System.Drawing.RectangleF) As Rectangle
