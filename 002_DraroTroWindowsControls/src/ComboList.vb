@@ -600,9 +600,7 @@ Public Class ComboList
     <ComVisible(True)> Public Sub UpdateDataSource()
 
         If DataSource IsNot Nothing Then
-            ' This is an exact-type comparison, so a class derived from DataTable does not match
-            ' here.
-            If DataSource.GetType Is GetType(DataTable) Then
+            If TypeOf DataSource Is DataTable Then
                 DataSourceType = eDataSourceType.DataTable
                 DataList = Nothing
 

@@ -1,5 +1,10 @@
 Imports DraroTro.WindowsControls
 
+''' <summary>A typed table, as a designer generates one.</summary>
+Public Class PeopleTable
+    Inherits DataTable
+End Class
+
 ''' <summary>
 ''' The List as a form hosts it: bound or filled by AddItem, checked, filtered, sorted.
 ''' </summary>
@@ -15,7 +20,8 @@ Public Class ListTests
         Dim checkedRows As New List(Of Object)
         AddHandler shown.ItemCheckedChanged, Sub(s, e) checkedRows.Add(e.DataBoundItem)
         Using form = Host(shown)
-            Dim data = DraroTro.WindowsControls.My.Functions.GetSampleData()
+            Dim data As New PeopleTable
+            data.Merge(DraroTro.WindowsControls.My.Functions.GetSampleData())
             shown.DataSource = data
             shown.SelectItemByHighlightIndex(1)
             shown.SelectItemByHighlightIndex(2)

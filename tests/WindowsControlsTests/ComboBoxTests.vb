@@ -3,6 +3,11 @@ Public Class ComboBoxPerson
     Public Property Name As String
 End Class
 
+''' <summary>A typed table, as a designer generates one.</summary>
+Public Class ComboBoxPeopleTable
+    Inherits DataTable
+End Class
+
 Public Class ComboBoxTests
 
     Private Shared Function People() As List(Of ComboBoxPerson)
@@ -171,7 +176,8 @@ Public Class ComboBoxTests
 
     <Fact>
     Public Sub DisplayAllRowLeadsTheListUntilItIsFiltered()
-        Dim table = DraroTro.WindowsControls.My.Functions.GetSampleData()
+        Dim table As New ComboBoxPeopleTable
+        table.Merge(DraroTro.WindowsControls.My.Functions.GetSampleData())
         For Each combo In {NewCombo(table, "First Name", "Id", True), NewCombo(People(), "Name", "Id", True)}
             Using form = Host(combo)
                 Assert.Equal(21 - If(combo.DataSource Is table, 0, 17), combo.ListBox.Items.Count)

@@ -231,7 +231,7 @@ Public Class List
                 Items.Clear()
 
                 ' Set the items in the list based on the data source type
-                If value.GetType Is GetType(DataTable) Then
+                If TypeOf value Is DataTable Then
                     Dim Data As DataTable = value
                     ' Save a reference to the datatable
                     Table = Data
@@ -1465,7 +1465,7 @@ Public Class List
     Function GetDataboundItem(ByVal Index As Integer) As Object
         If DataSource IsNot Nothing Then
 
-            If DataSource.GetType Is GetType(DataTable) Then
+            If TypeOf DataSource Is DataTable Then
                 Return Table.Rows(Index)
             ElseIf DataSource.GetType Is GetType(DataGridViewColumnCollection) Then
                 Return Columns(Index)
@@ -1485,7 +1485,7 @@ Public Class List
 
         If DataSource IsNot Nothing Then
 
-            If DataSource.GetType Is GetType(DataTable) Then
+            If TypeOf DataSource Is DataTable Then
                 ' Return a new datatable that has the selected items
                 Dim TableItems As DataTable = Table.Clone
                 For Each Index As Integer In IndicesList
